@@ -11,8 +11,8 @@ Public Module DirectShowUtility
 
 		Try
 			' A malformed CLSID string fails in New Guid and is traced and rethrown the same way
-			' as a failed creation.
-			InstanceObj = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid(CLSIDString)))
+			' as a failed creation. The class is the program's own whose Guid is the CLSID.
+			InstanceObj = Activator.CreateInstance(Array.Find(GetType(DirectShowUtility).Assembly.GetTypes(), Function(t) t.IsClass AndAlso t.GUID = New Guid(CLSIDString)))
 		Catch ex As Exception
 			Trace.WriteLine("インスタンスを作成できません。- " & CLSIDString)
 			' Throw without an argument keeps the original stack trace.
@@ -31,7 +31,7 @@ Public Module DirectShowUtility
 		If Obj IsNot Nothing Then
 			' ByRef lets this clear the caller's variable, so a second release of the same field
 			' does nothing.
-			System.Runtime.InteropServices.Marshal.ReleaseComObject(Obj)
+			If System.Runtime.InteropServices.Marshal.IsComObject(Obj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Obj)
 			Obj = Nothing
 		End If
 

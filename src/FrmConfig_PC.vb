@@ -680,7 +680,7 @@ Friend Class FrmConfig_PC
 
 
         'ビットマップ生成
-        Dim Bm As New Bitmap(lngWidth, lngHeight, -4 * lngWidth, PixelFormat.Format32bppRgb, CType(CInt(MpIntptr) + (lngBuffSize - 4 * lngWidth), IntPtr))
+        Dim Bm As New Bitmap(lngWidth, lngHeight, -4 * lngWidth, PixelFormat.Format32bppRgb, IntPtr.Add(MpIntptr, lngBuffSize - 4 * lngWidth))
         Dim b As Bitmap
         Select Case pintKind
             Case 0																	'フル画素時

@@ -643,7 +643,7 @@ Partial Public Class Frm_Main
         ' end and are stored bottom-up. Starting at the last row and using a negative stride turns
         ' it top-down. For a 640x480 frame one row is 2560 bytes, so scan0 is buffer + size - 2560
         ' and the stride is -2560. This assumes 32 bits per pixel.
-        Dim bmp1 As New System.Drawing.Bitmap(lWidth, lHeight, -1 * lWidth * 4, PixelFormat.Format32bppRgb, CType(CInt(lpDiBbuffer) + (ppBitmap - (lWidth * 4)), System.IntPtr))
+        Dim bmp1 As New System.Drawing.Bitmap(lWidth, lHeight, -1 * lWidth * 4, PixelFormat.Format32bppRgb, IntPtr.Add(lpDiBbuffer, ppBitmap - (lWidth * 4)))
         Dim bmp2 As System.Drawing.Bitmap
 
         If pintKind = 0 Then

@@ -335,13 +335,13 @@ Partial Public Class Frm_Main
         If Me.mintGraphState = 1 Then
 
             With mGrp
-                If .State = FilterGraphManager.FilterState.State_Stopped Then
+                If .State = FilterGraphManager.GraphState.Stop Then
                     .StopWhenReady()
                 End If
             End With
 
             With mGrp3
-                If .State = FilterGraphManager.FilterState.State_Stopped Then
+                If .State = FilterGraphManager.GraphState.Stop Then
                     .StopWhenReady()
                 End If
             End With
@@ -349,13 +349,13 @@ Partial Public Class Frm_Main
         Else
 
             With mGrp2
-                If .State = FilterGraphManager.FilterState.State_Stopped Then
+                If .State = FilterGraphManager.GraphState.Stop Then
                     .StopWhenReady()
                 End If
             End With
 
             With mGrp4
-                If .State = FilterGraphManager.FilterState.State_Stopped Then
+                If .State = FilterGraphManager.GraphState.Stop Then
                     .StopWhenReady()
                 End If
             End With

@@ -19,22 +19,22 @@ Partial Public Class Frm_Main
                 ' mGrp2 and mGrp4. Both graphs of the active pair are read here without a Nothing
                 ' check.
                 If (mintGraphState = 1) Then
-                    If ((mGrp.State = FilterState.Stopped)) Then
+                    If ((mGrp.State = FilterGraphManager.GraphState.Stop)) Then
                         mGrp.CurrentPosition = 0
                         mGrp.StopWhenReady()
                     End If
 
-                    If ((mGrp3.State = FilterState.Stopped)) Then
+                    If ((mGrp3.State = FilterGraphManager.GraphState.Stop)) Then
                         mGrp3.CurrentPosition = 0
                         mGrp3.StopWhenReady()
                     End If
                 Else
-                    If (mGrp2.State = FilterState.Stopped) Then
+                    If (mGrp2.State = FilterGraphManager.GraphState.Stop) Then
                         mGrp2.CurrentPosition = 0
                         mGrp2.StopWhenReady()
                     End If
 
-                    If ((mGrp4.State = FilterState.Stopped)) Then
+                    If ((mGrp4.State = FilterGraphManager.GraphState.Stop)) Then
                         mGrp4.CurrentPosition = 0
                         mGrp4.StopWhenReady()
                     End If
@@ -855,7 +855,7 @@ Partial Public Class Frm_Main
 
                 ' Only a stopped graph gets StopWhenReady after the seek. A running or paused
                 ' graph keeps its state.
-                If (mGrpw.State = FilterState.Stopped) Then
+                If (mGrpw.State = FilterGraphManager.GraphState.Stop) Then
                     mGrpw.StopWhenReady()
                 End If
 
@@ -872,7 +872,7 @@ Partial Public Class Frm_Main
                 ' the second graph of the pair.
                 intDrawCnt = mGrpw.CurrentPosition
 
-                If (mGrpw.State = FilterState.Stopped) Then
+                If (mGrpw.State = FilterGraphManager.GraphState.Stop) Then
                     mGrpw.StopWhenReady()
                 End If
 
@@ -889,7 +889,7 @@ Partial Public Class Frm_Main
 
                 intDrawCnt = mGrpw.CurrentPosition
 
-                If (mGrpw.State = FilterState.Stopped) Then
+                If (mGrpw.State = FilterGraphManager.GraphState.Stop) Then
                     mGrpw.StopWhenReady()
                 End If
 
@@ -903,7 +903,7 @@ Partial Public Class Frm_Main
                 End If
 
                 intDrawCnt = mGrpw.CurrentPosition
-                If (mGrpw.State = FilterState.Stopped) Then
+                If (mGrpw.State = FilterGraphManager.GraphState.Stop) Then
                     mGrpw.StopWhenReady()
                 End If
 

@@ -4,11 +4,6 @@ Partial Public Class Frm_Main
     Private Const DEF_TITLE_VER_1000 As String = "PROⅣ View"
 
 
-    ''' <summary>
-    ''' Step added to reach each of the two regions that follow intShockEvInfoAllStart, so both are
-    ''' 31744 bytes long.
-    ''' </summary>
-    Private Const DEF_UOF_Pr4_LOGADR As Integer = 31744
 
 
     Private Const DEF_IMG_PAUSE_ACT As String = "Pause.png"

@@ -5,11 +5,6 @@ Imports DirectShowUtility
 Partial Public Class Frm_Main
     Inherits Form
 
-    ''' <summary>
-    ''' Clip numbers split at this base: the quotient names the folder and the remainder names the
-    ''' .dat file. For example, 1234 gives "12\34.dat" under the root directory.
-    ''' </summary>
-    Private Const POSITIONBIAS As Double = 100
 
     Private Sub PrSubBGW_DoWork_Menu(ByVal pWorker As System.ComponentModel.BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs)
         Dim intPer As Integer

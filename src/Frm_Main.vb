@@ -66,13 +66,14 @@ Partial Public Class Frm_Main
 
    Const DEF_NAME_GMAPINI = "GMapInfo.dat"   'Googlemaps用ini
 
-   Dim mMGrp As DirectShowUtility.FilterGraphManager
+   Dim mMGrp As New DirectShowUtility.FilterGraphManager
    Dim mMGrp2 As DirectShowUtility.FilterGraphManager
 
-   Dim mGrp As DirectShowUtility.FilterGraphManager
-   Dim mGrp2 As DirectShowUtility.FilterGraphManager
-   Dim mGrp3 As DirectShowUtility.FilterGraphManager
-   Dim mGrp4 As DirectShowUtility.FilterGraphManager
+   Dim mGrp As New DirectShowUtility.FilterGraphManager
+   Dim mGrp2 As New DirectShowUtility.FilterGraphManager
+   Dim mGrp3 As New DirectShowUtility.FilterGraphManager
+   Dim mGrp4 As New DirectShowUtility.FilterGraphManager
+   Private PrVarDatfilepath As String
 
    Private mEventCancel As Boolean                                                  'イベントキャンセル
    Private mstrFileName As String                                                   '再生するファイル名

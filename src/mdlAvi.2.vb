@@ -8,8 +8,6 @@ Partial Module mdlAvi
 
     'ブロック定義
 
-    Private Const DEF_SOF_DTADR = 448
-    Private Const DEF_OOF_DTADR = 472
 
 
     'システムデータ格納変数

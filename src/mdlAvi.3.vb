@@ -3,15 +3,6 @@ Imports System.IO
 Partial Module mdlAvi
 
 #Region "Const"
-    Private Const DEF_AOF_CPADR = &HB0
-    Private Const DEF_EOF_PROTECT = &H12
-    Private Const DEF_HOF_FCAMADR = &H40
-    Private Const DEF_HOF_FCAMINF_P4 = &H140
-    Private Const DEF_HOF_CODEC = &H2C
-    Private Const DEF_HOF_JPGSET = &HD8
-    Private Const DEF_HOF_SAFCTD = &H63
-    Private Const DEF_HOF_IMTUKARE = &H69
-    Private Const DEF_AVH_ALLFRC2 = &H8C
 #End Region
 
     '*同期*

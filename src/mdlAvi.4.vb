@@ -1,17 +1,7 @@
 Imports System.IO
 
 Partial Module mdlAvi
-    Private Const DEF_AOF_CPADR = &HB0             'カメラごと4byte
-    Private Const DEF_EOF_PROTECT = &H12           'プロテクトコード(dword=8byte)(pos18-76)
-    Private Const DEF_EOF_IOFST_1 = &H50           '時間関連のオフセット
-    Private Const DEF_HOF_PREVNO As Integer = &H1A '前ファイルNo(word)
-    Private Const DEF_HOF_FCAMADR As Integer = &H40 '各ヘッダーのアドレス
-    Private Const DEF_HOF_FCAMINF_P4 As Integer = &H140 ' P4
-    Private Const DEF_HOF_CODEC As Integer = &H2C '+1byte Codec
 
-    Private Const DEF_AVH_ALLFRC2 As Integer = &H8C '全体フレーム数
-    Public Const DEF_DIR_TMP As String = "ApTemp" & "\"
-    Public Const DEF_DIR_SDTMP As String = "SdTemp" & "\"
 
     Public Function PuFncGetJpg22(ByVal pPath As String, ByVal pFileNo As Integer, ByVal pState As Integer, ByVal pintNo As Integer) As String
         Dim bytAllFile() As Byte

@@ -1,17 +1,5 @@
 Imports System.Threading
 Partial Module mdlAvi
-    Private Const DEF_AOF_CPADR As Integer = &HB0
-    Private Const DEF_HOF_FCAMADR As Integer = &H40 'フロントカメラアドレス相対開始位置
-    Private Const DEF_HOF_CODEC As Integer = &H2C  'コーデック相対開始位置
-    Private Const DEF_HOF_JPGSET As Integer = &HD8 'JPEG設定
-    Private Const DEF_HOF_RECMOD As Integer = &H187 '録画モードNo  
-    Private Const DEF_HOF_GMAX_X As Integer = &H1D2 '最高G Bug #130
-    Private Const DEF_HOF_GMAX_Y As Integer = &H1D4
-    Private Const DEF_HOF_GMAX_Z As Integer = &H1D6  '最高G
-    Private Const DEF_AVH_ALLFRC2 As Integer = &H8C  'AVIヘッダに総フレーム数(Bug#157)
-    Private Const DEF_AVI_FILE_SIZE_SW As Integer = 8912896 '8.5M
-    Private Const DEF_AVI_IDX1_SIZE As Integer = 4194304   '4.0M
-    Private Const DEF_AVI_DATA_SIZE As Integer = 16777216  '16.0M
     ''' <summary>
     ''' AVIデータのない動画でも50/60fpsの別なくAVIヘッダーを作成するように修正
     ''' </summary>

@@ -3,10 +3,7 @@ Imports System.Runtime.InteropServices
 
 Partial Module mdlAvi
 
-    Private Const DEF_HOF_FCAMADR As Integer = &H40
-    Private Const DEF_AVI_IDX1_SIZE As Integer = &H100000 * 4    '4MB
 
-    Private Const DEF_AVI_DATA_SIZE_EV As Integer = &H100000 * 3 '3MB
 
 
 

@@ -3,11 +3,6 @@ Option Explicit On
 
 Partial Module mdlAvi
 
-    ''' <summary>
-    ''' Cap on the merged idx1. At 16 bytes per entry it holds up to 2,097,151 entries after the
-    ''' 8-byte header.
-    ''' </summary>
-    Private Const DEF_AVI_EXIDX1_SIZE As Integer = 32 * 1024 * 1024
 
     Public Sub PuSubMkAvi_Export(ByVal pstrSavePath As String, ByVal pstrSaveFName As String, ByVal pintStart As Integer, ByVal pintEnd As Integer, ByVal pintCamNo As Integer)
 

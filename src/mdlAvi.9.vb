@@ -52,32 +52,22 @@ Partial Module mdlAvi
         Dim intNoDateTitleCnt As Integer        '工場出荷時のタイトルNo設定（Report出力区別用）
         Dim strSdCardName As String             'SDカード名（Report出力用）
         Dim intAllDataZero As Integer
+
+        Public Class SubForm
+            Public Enum Frames
+                Al = 0
+                Sw = 1
+                Ev = 2
+                Sp = 3
+                Pa = 6
+                Pe = 7
+            End Enum
+        End Class
     End Structure
 
-    Private Const DEF_HOF_FCAMADR As Integer = &H40
-    Private Const DEF_HOF_SMACTD = &H61
-    Private Const DEF_HOF_SWTCTD = &H62
-    Private Const DEF_HOF_SAFCTD = &H63
-    Private Const DEF_HOF_DTMCTD = &H65
 
-    Private Const DEF_HOF_IMTUKARE As Integer = &H69     '20240820追加
-    Private Const DEF_HOF_IMNEMUKE As Integer = &H6A
-    Private Const DEF_HOF_IMEYECLOSE As Integer = &H6B
-    Private Const DEF_HOF_IMSLEEP As Integer = &H6C
-    Private Const DEF_HOF_IMOPERATE As Integer = &H6D
-    Private Const DEF_HOF_IMOUTSIDE As Integer = &H6E
-    Private Const DEF_HOF_IMDRVMONO As Integer = &H6F
-    Private Const DEF_HOF_IMNOTFACE As Integer = &H71
-    Private Const DEF_HOF_IMFMUPSTAT As Integer = &H72
-    Private Const DEF_HOF_IMFMUPCOMP As Integer = &H73
-    Private Const DEF_HOF_IMRESERVE2 As Integer = &H75
-    Private Const DEF_HOF_IMX7TEMPSENSOR As Integer = &H77
 
-    Private Const DEF_HOF_OPCAMERASIZE As Integer = &HC1
 
-    Private Const DEF_JCM_ACSENX As Integer = &H56      'acceleration sensor X
-    Private Const DEF_JCM_ACSENY As Integer = &H58      'acceleration sensor Y
-    Private Const DEF_JCM_ACSENZ As Integer = &H5A      'acceleration sensor Z
     ''' <summary>
     ''' One entry per frame record, filled by PuFncSetGrphData.
     ''' </summary>
