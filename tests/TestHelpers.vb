@@ -1,0 +1,18 @@
+''' <summary>Reaches the program's private members the way its own code calls them.</summary>
+Public Module Helpers
+
+    Private Const AnyMember As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
+
+    Public Function Field(target As Object, name As String) As Object
+        'WithEvents fields are kept under "_" and their name.
+        Dim t As Type = If(TypeOf target Is Type, DirectCast(target, Type), target.GetType())
+        Dim fi As FieldInfo = If(t.GetField(name, AnyMember), t.GetField("_" & name, AnyMember))
+        Return fi.GetValue(If(TypeOf target Is Type, Nothing, target))
+    End Function
+
+    Public Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
+        Dim t As Type = If(TypeOf target Is Type, DirectCast(target, Type), target.GetType())
+        Return t.GetMethod(name, AnyMember).Invoke(If(TypeOf target Is Type, Nothing, target), args)
+    End Function
+
+End Module
