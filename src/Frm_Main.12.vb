@@ -665,7 +665,7 @@ Partial Public Class Frm_Main
         ' A save exception is caught so that the unmanaged buffer and both bitmaps below are still
         ' released.
         Try
-            bmp2.Save(pstrFilePath, System.Drawing.Imaging.ImageFormat.Jpeg)
+            bmp2.Save(IO.Path.GetFullPath(pstrFilePath), System.Drawing.Imaging.ImageFormat.Jpeg)
 
         Catch ex As Exception
             Exit Try

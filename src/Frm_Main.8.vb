@@ -396,7 +396,7 @@ Partial Public Class Frm_Main
                 With PictBoxs(intOut)
                     ' The loaded image holds its file open until disposed. VScrBar_ValueChanged
                     ' disposes it before replacing it.
-                    .Image = System.Drawing.Image.FromFile(strImgFile)
+                    .Image = System.Drawing.Image.FromFile(IO.Path.GetFullPath(strImgFile))
                     .SizeMode = PictureBoxSizeMode.StretchImage
                 End With
                 intOut = intOut + 1
@@ -640,7 +640,7 @@ Partial Public Class Frm_Main
                         .Image.Dispose()
                     End If
 
-                    .Image = System.Drawing.Image.FromFile(strImgFile)
+                    .Image = System.Drawing.Image.FromFile(IO.Path.GetFullPath(strImgFile))
                     .SizeMode = PictureBoxSizeMode.StretchImage
                 End With
 

@@ -115,7 +115,7 @@ Public Class FilterGraphStub
             Dim size As Integer = BitConverter.ToInt32(b, i + 4)
             If tag = id Then Return i
             If tag = "LIST" OrElse tag = "RIFF" Then
-                If Text.Encoding.ASCII.GetString(b, i + 8, 4) = id Then Return i + 4
+                If Text.Encoding.ASCII.GetString(b, i + 8, 4) = id Then Return i
                 If Text.Encoding.ASCII.GetString(b, i + 8, 4) <> "movi" Then
                     Dim r As Integer = FindChunk(b, id, i + 12, Math.Min(last, i + 8 + size))
                     If r >= 0 Then Return r
