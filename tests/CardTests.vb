@@ -77,4 +77,71 @@ Public Class CardTests
         End Using
     End Sub
 
+    'The checks of PrFncCheckSystemFiles, without its message boxes: a system.sys whose checksum
+    'fails, a setup.dat whose checksum fails, and a system.sys whose pass key is not the card's.
+    <Fact>
+    Public Sub DamagedFilesAndForeignPassKeyAreRefused()
+        Dim key As UInteger
+        Dim root = NewCard(3)
+        Using f = OpenForm(root)
+            Assert.True(CheckFile(f, "PrFncIniChkSystem", key))
+            Assert.True(CheckFile(f, "PrFncIniChkSetupData", key))
+
+            Dim sys = File.ReadAllBytes(root & "System.sys")
+            sys(100) = sys(100) Xor &HFF
+            WriteBoth(root, "ystem.sys", sys)
+            Assert.False(CheckFile(f, "PrFncIniChkSystem", key))
+
+            sys(100) = sys(100) Xor &HFF
+            BitConverter.GetBytes(&H55555555UI).CopyTo(sys, 36)
+            BitConverter.GetBytes(CUInt(Helpers.CallPrivate(f, "PrFncAddSum", sys, 0, 106492))).CopyTo(sys, 106492)
+            WriteBoth(root, "ystem.sys", sys)
+            Assert.True(CheckFile(f, "PrFncIniChkSystem", key))
+            Assert.Equal(&H55555555UI, key)
+            Assert.False(CheckFile(f, "PrFncIniChkSetupData", key))
+
+            Dim setup = File.ReadAllBytes(root & "Setup.dat")
+            setup(200) = setup(200) Xor &HFF
+            WriteBoth(root, "etup.dat", setup)
+            Assert.False(CheckFile(f, "PrFncIniChkSetupData", &H1234ABCDUI))
+        End Using
+    End Sub
+
+    'A password card (setup.dat &H55) is opened by its four characters in FrmID; a wrong one is
+    'refused, counted in intPWNGCnt and the boxes are emptied for the next try.
+    <Fact>
+    Public Sub PasswordCardAsksForItsCode()
+        Dim key As UInteger
+        Using f = OpenForm(NewCard(3, "1A2Z")), id As New FrmID()
+            Assert.True(CheckFile(f, "PrFncIniChkSystem", key))
+            Assert.True(CheckFile(f, "PrFncIniChkSetupData", key))
+            Assert.Equal(&H55, CInt(Helpers.Field(Helpers.Field(Mdl, "SetUp_PW"), "PWOnOff")))
+
+            Mdl.GetField("intPWNGCnt").SetValue(Nothing, 0)
+            Helpers.CallPrivate(id, "FrmID_Load", id, EventArgs.Empty)
+            Dim boxes() As TextBox = Helpers.Field(id, "TextBoxs")
+            For Each code In {"1A2Y", "1A2Z"}
+                For i = 0 To 3 : boxes(i).Text = code(i) : Next
+                Helpers.CallPrivate(id, "Btn_OK_Click", id, EventArgs.Empty)
+                If code = "1A2Y" Then
+                    Assert.Equal(1, Helpers.Field(Mdl, "intPWNGCnt"))
+                    Assert.False(Helpers.Field(Helpers.Field(Mdl, "SetUp_PW"), "blnPwInOK"))
+                    Assert.Equal("", boxes(0).Text)
+                End If
+            Next
+            Assert.True(Helpers.Field(Helpers.Field(Mdl, "SetUp_PW"), "blnPwInOK"))
+        End Using
+    End Sub
+
+    Private Shared Function CheckFile(f As Frm_Main, name As String, ByRef key As UInteger) As Boolean
+        Dim a() As Object = {0, key}
+        CheckFile = Helpers.CallPrivate(f, name, a)
+        key = a(1)
+    End Function
+
+    Private Shared Sub WriteBoth(root As String, name As String, data As Byte())
+        File.WriteAllBytes(root & "S" & name, data)
+        File.WriteAllBytes(root & "s" & name, data)
+    End Sub
+
 End Class
