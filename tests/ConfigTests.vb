@@ -217,6 +217,7 @@ Public Class ConfigTests
                         Assert.Equal(tried = code, CBool(Helpers.Field(Helpers.Field(Mdl, "SetUp_PW"), "blnPwInOK")))
                     Next
                 End Using
+                SetField("SetUp_PW", "blnPwInOK", False) 'as before the card check, for other tests
             Next
             Dim log = File.ReadAllBytes(root & "setup.dat").Skip(If(model = 4, &H7C70, &H1C70)).Take(192).ToArray()
             Assert.Equal({8, 1, 10, 2, 35, 8, 255, 255, 255, 255}, {12, 10, 11, 14, 15, 108, 106, 107, 110, 111}.Select(Function(i) CInt(log(i))))
