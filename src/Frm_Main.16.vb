@@ -361,8 +361,8 @@ Partial Public Class Frm_Main
             Buffer.BlockCopy(pbytSetUp, DEF_UOF_SDNADR, bytSdName, 0, 500)
         End If
 
-        ' Decoded as UTF-16 little-endian.
-        Dim strWork As String = System.Text.Encoding.Unicode.GetString(bytSdName)
+        ' Decoded as UTF-16 little-endian, up to the first NUL, where the name ends.
+        Dim strWork As String = System.Text.Encoding.Unicode.GetString(bytSdName).Split(ChrW(0))(0)
 
         Dim strVal As String
         PrSubGetSetup_SdName = strWork
@@ -370,7 +370,7 @@ Partial Public Class Frm_Main
         If strWork <> Nothing Then
             ' Characters are filtered only when the text contains CRLF; CR, LF, NUL and '?' (code
             ' 63) are then dropped. Without CRLF the text is returned unfiltered, and Trim removes
-            ' only spaces, not NUL padding.
+            ' only spaces.
             If strWork.IndexOf(vbCrLf) >= 0 Then
                 PrSubGetSetup_SdName = Nothing
                 For ii = 0 To strWork.Length - 1
