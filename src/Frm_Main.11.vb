@@ -263,7 +263,7 @@ Partial Public Class Frm_Main
         If edge Then
             Return IO.Path.GetFileName(WebView21.CoreWebView2.Source)
         Else
-            Return IO.Path.GetFileName(WebBrowser1.Url.LocalPath)
+            Return IO.Path.GetFileName(WebBrowser1.Url?.LocalPath)
         End If
     End Function
 

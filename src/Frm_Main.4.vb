@@ -451,7 +451,7 @@ Partial Class Frm_Main
                 End If
 
                 If SBLbl_Status.Text = "再生中" Or SBLbl_Status.Text = "一時停止中" Then
-                    If Not PrSubBrowserVisibleGet(EdgeBrowser) OrElse PrSubBrowserGetPath(EdgeBrowser) = "isfv_op2.html" Then
+                    If Not PrSubBrowserVisibleGet(EdgeBrowser) OrElse PrSubBrowserGetPath(EdgeBrowser) = "isfv_op2.html" OrElse PrSubBrowserGetPath(EdgeBrowser) Is Nothing Then
                         Exit Sub
                     End If
                     If PrSubBrowserGetPath(EdgeBrowser) <> "isfv_op.html" Then
