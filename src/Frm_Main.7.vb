@@ -137,7 +137,7 @@ Partial Public Class Frm_Main
 
                     SBLbl_Status.Text = "停止中"
                     With PictBoxs(i)
-                        .Image = Image.FromFile(strDrc_Index + Sys.strAllTitle(Sys.MkAvi.intArrayNo) + ".jpg")
+                        .Image = Image.FromFile(IO.Path.GetFullPath(strDrc_Index + Sys.strAllTitle(Sys.MkAvi.intArrayNo) + ".jpg"))
                         .SizeMode = PictureBoxSizeMode.StretchImage
                     End With
 
