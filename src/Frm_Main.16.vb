@@ -368,10 +368,9 @@ Partial Public Class Frm_Main
         PrSubGetSetup_SdName = strWork
 
         If strWork <> Nothing Then
-            ' Characters are filtered only when the text contains CRLF; CR, LF, NUL and '?' (code
-            ' 63) are then dropped. Without CRLF the text is returned unfiltered, and Trim removes
-            ' only spaces, not NUL padding.
-            If strWork.IndexOf(vbCrLf) >= 0 Then
+            ' The field is NUL padded: CR, LF, NUL and '?' (code 63, also the odd 501st byte)
+            ' are dropped, so the name is left without its padding.
+            If strWork.IndexOf(vbNullChar) >= 0 Then
                 PrSubGetSetup_SdName = Nothing
                 For ii = 0 To strWork.Length - 1
                     strVal = strWork.Substring(ii, 1)

@@ -44,7 +44,7 @@ Public Class CardTests
             Dim a() As Object = {0UI}
             Assert.True(Helpers.CallPrivate(f, "PrFncCheckSystemFiles", a))
             Assert.Equal(&H1234ABCDUI, CUInt(a(0)))
-            Assert.Equal("SYNTH-CARD", DirectCast(Helpers.Field(f, "LblSDCard"), Label).Text.Split(ChrW(0))(0))
+            Assert.Equal("SYNTH-CARD", DirectCast(Helpers.Field(f, "LblSDCard"), Label).Text)
 
             Dim temp = Path.GetDirectoryName(root.TrimEnd("\"c)) & "\prov\"
             SetSys("strTempDir", temp)
