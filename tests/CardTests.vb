@@ -3,6 +3,7 @@ Imports PRO4View
 ''' <summary>Opening a card folder as Timer_Status_Tick does: model check, PrFncCheckSystemFiles,
 ''' the category lists and the thumbnail list, on cards that CardMaker writes.</summary>
 Public Class CardTests
+    Implements IDisposable
 
     Private Shared ReadOnly Mdl As Type = GetType(Frm_Main).Assembly.GetType("PRO4View.mdlAvi")
 
@@ -17,11 +18,18 @@ Public Class CardTests
         Mdl.GetField("Sys").SetValue(Nothing, s)
     End Sub
 
-    Private Shared Function NewCard(model As Integer, Optional password As String = Nothing) As String
-        Dim dir = Path.Combine(Path.GetTempPath(), "cardtest_" & Guid.NewGuid().ToString("N"), "card")
-        CardMaker.Write(dir, model, password)
-        Return dir & "\"
+    Private ReadOnly made As New List(Of String)
+
+    Private Function NewCard(model As Integer, Optional password As String = Nothing) As String
+        Dim dir = Path.Combine(Path.GetTempPath(), "cardtest_" & Guid.NewGuid().ToString("N"))
+        made.Add(dir)
+        CardMaker.Write(Path.Combine(dir, "card"), model, password)
+        Return Path.Combine(dir, "card") & "\"
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each d In made : Directory.Delete(d, True) : Next
+    End Sub
 
     'The form as Timer_Status_Tick leaves it before the checks: root set, model read from setup.dat.
     Private Shared Function OpenForm(root As String) As Frm_Main
@@ -52,7 +60,7 @@ Public Class CardTests
                 Directory.CreateDirectory(temp & "ApTemp\" & d)
             Next
             Helpers.CallPrivate(f, "PrSubMakeResourceData", temp & "ApTemp\", "NowLoading.jpg")
-            Dim h = f.Handle
+            Dim h = f.Handle 'PrSubMakeDspData hands each frame grab to the form through Invoke
             Helpers.CallPrivate(Mdl, "PuSubReadSystemFile", 0)
             Assert.Equal(3, SysOf("intCountChapter"))
             Helpers.CallPrivate(f, "PrSubMakeDspData_Ini", 0)
