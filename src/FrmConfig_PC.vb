@@ -472,9 +472,10 @@ Friend Class FrmConfig_PC
             Dim j As Integer = files(i).LastIndexOf("_0_")
             Dim NewFolder As String = files(i).Substring(0, j) & "_0_" & i.ToString & ".jpg"
             If PuFncFileExist(NewFolder) = True Then
-                Dim bmp As System.Drawing.Image = System.Drawing.Image.FromFile(NewFolder)
+                Dim bmp As System.Drawing.Image = System.Drawing.Image.FromFile(IO.Path.GetFullPath(NewFolder))
                 Dim thumb As System.Drawing.Image = SubFncCreateThumbnail(bmp, intWidth, intHight)
-                ImageList1.Images.Add(thumb)
+                ' The list is given its own copy, as Windows' ImageList makes one: thumb is disposed below.
+                ImageList1.Images.Add(CType(thumb.Clone(), System.Drawing.Image))
                 ' The item index later becomes the track number in the copied file names, so items
                 ' must be added in track order with image index i.
                 ListView1.Items.Add("Track " & (i + 1).ToString, i)
@@ -695,7 +696,7 @@ Friend Class FrmConfig_PC
                 End If
         End Select
 
-        b.Save(pstrFilePath, Imaging.ImageFormat.Jpeg)								'ファイル出力
+        b.Save(IO.Path.GetFullPath(pstrFilePath), Imaging.ImageFormat.Jpeg)								'ファイル出力
         ' Bm reads the unmanaged buffer directly, so the buffer is freed only after the resized
         ' copy b has been saved.
         Runtime.InteropServices.Marshal.FreeHGlobal(MpIntptr)						'イメージキャプチャー用バッファー解放
