@@ -2,6 +2,7 @@ Imports PRO4View
 
 ''' <summary>Saving what is seen: the CSV logs of travel and events, the AVI copy and the JPEG still.</summary>
 Public Class SaveTests
+    Implements IDisposable
 
     Private Shared ReadOnly Avi As Type = GetType(Frm_Main).Assembly.GetType("PRO4View.mdlAvi")
     Private Shared ReadOnly SJis As Text.Encoding = Text.Encoding.GetEncoding("shift_jis")
@@ -20,11 +21,18 @@ Public Class SaveTests
         Return model
     End Function
 
-    Private Shared Function TempDir() As String
+    Private ReadOnly Dirs As New List(Of String)
+
+    Private Function TempDir() As String
         Dim d = Path.Combine(Path.GetTempPath(), "save_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(d)
+        Dirs.Add(d)
         Return d
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each d In Dirs : Directory.Delete(d, True) : Next
+    End Sub
 
     'The log choice of frmMakeLog, then the travel and event CSV of a model-3 card: one row per trip
     'and one per event, in Shift_JIS, under the headers the writers give.
@@ -100,6 +108,83 @@ Public Class SaveTests
             File.WriteAllBytes(sysFile, good)
             Assert.True(Helpers.CallPrivate(f, "PrFncMkCsvEvent", Path.Combine(outDir, "Ev.csv")))
             Assert.False(File.Exists(Path.Combine(outDir, "Ev.csv")))
+        End Using
+    End Sub
+
+    'A card's first recording (20240517102000: blocks 0 and 1, red and blue frames in turn) built
+    'into its clip by the program's own code, as the list click does, opened on the form.
+    Private Shared Function BuildClip(card As String) As Frm_Main
+        CardMaker.Write(card, 3)
+        Dim f As New Frm_Main()
+        Helpers.CallPrivate(f, "PrSubSetCtrls")
+        OpenCard(f, card)
+        Dim sys As ValueType = Helpers.Field(Avi, "Sys")
+        sys.GetType().GetField("strRootDir").SetValue(sys, card & "\")
+        sys.GetType().GetField("strTempDir").SetValue(sys, card & "\prov\")
+        SetModule("Sys", sys)
+        Assert.True(Helpers.CallPrivate(f, "PrFncCheckSystemFiles", New Object() {0UI}))
+        Directory.CreateDirectory(Path.Combine(card, "prov", "ApTemp", "Al"))
+        Dim h = f.Handle
+        Helpers.CallPrivate(Avi, "PuSubReadSystemFile", 0)
+        Helpers.CallPrivate(f, "PrSubMakeDspData_Ini", 0)
+        Helpers.CallPrivate(f, "PrSubMakeDspData", 0, 6)
+        Helpers.CallPrivate(f, "PrSubMakeResourceData", card & "\prov\ApTemp\", "NowLoading.jpg")
+        Helpers.CallPrivate(f, "PrSubDspMenu", 0)
+        Helpers.CallPrivate(Avi, "PuSubMkAvi_ini", 0, 0)
+        Helpers.CallPrivate(Avi, "PuSubMkAvi", 0, 0)
+        Return f
+    End Function
+
+    Private Shared Function SavePath() As String
+        Return Helpers.Field(Helpers.Field(Avi, "Sys"), "MkAvi").strSavePath
+    End Function
+
+    'The JPEG button on a paused clip writes the frame of the big view, full size, to the desktop
+    'as yyMMdd_HHmmss.jpg: at 1.0 s (frame 11) the blue frame, at 1.1 s (frame 12) the red one.
+    <Fact>
+    Public Sub JpegStillIsThePausedFrameOnTheDesktop()
+        Dim card = TempDir()
+        Dim desk = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
+        Directory.CreateDirectory(desk)
+        Using f = BuildClip(card)
+            Dim g As DirectShowUtility.FilterGraphManager = Helpers.Field(f, "mGrp")
+            g.OpenFile(SavePath() & "20240517102000_0_0.avi")
+            g.Pause()
+            f.GetType().GetField("mintGraphState", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, 1)
+            CType(Helpers.Field(f, "Btn_MkJpg"), Button).ImageKey = "jpg_out.png"
+            For Each c In {Color.Blue, Color.Red}
+                g.CurrentPosition = If(c = Color.Blue, 1.0, 1.1)
+                Dim before = Directory.GetFiles(desk, "*.jpg")
+                Helpers.CallPrivate(f, "Btn_MkJpg_Click", f, EventArgs.Empty)
+                Dim made = Directory.GetFiles(desk, "*.jpg").Except(before).Single()
+                Assert.Matches("^\d{6}_\d{6}\.jpg$", Path.GetFileName(made))
+                Using bmp As New Bitmap(made)
+                    Assert.Equal(New Size(64, 48), bmp.Size)
+                    Dim px = bmp.GetPixel(32, 24)
+                    Assert.True(Math.Abs(CInt(px.R) - c.R) < 40 AndAlso Math.Abs(CInt(px.B) - c.B) < 40, px.ToString())
+                End Using
+                File.Delete(made)
+                Threading.Thread.Sleep(1000)
+            Next
+        End Using
+    End Sub
+
+    'The AVI dialog (FrmConfig_PC) makes one thumbnail per track of the clip through the graph
+    '(thumb\<title14>_0_N.jpg, half size plus 4 rows) and lists the tracks to choose from.
+    <Fact>
+    Public Sub AviDialogListsTheClipTracksWithThumbnails()
+        Dim card = TempDir()
+        Using f = BuildClip(card), dlg = CType(Activator.CreateInstance(Avi.Assembly.GetType("PRO4View.FrmConfig_PC"), True), Form)
+            Dim h = dlg.Handle
+            Helpers.CallPrivate(dlg, "PrSubMakeDspThumbnail", SavePath())
+            Using bmp As New Bitmap(Path.GetFullPath(SavePath() & "thumb\20240517102000_0_0.jpg"))
+                Assert.Equal(New Size(32, 28), bmp.Size)
+                Assert.True(bmp.GetPixel(16, 14).R > 200, bmp.GetPixel(16, 14).ToString())
+            End Using
+            Helpers.CallPrivate(dlg, "PrSubSetTrackData")
+            Dim lv As ListView = Helpers.Field(dlg, "ListView1")
+            Assert.Equal({"Track 1"}, lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+            Assert.Equal(New Size(142, 80), lv.LargeImageList.Images(0).Size)
         End Using
     End Sub
 
