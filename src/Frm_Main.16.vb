@@ -361,17 +361,16 @@ Partial Public Class Frm_Main
             Buffer.BlockCopy(pbytSetUp, DEF_UOF_SDNADR, bytSdName, 0, 500)
         End If
 
-        ' Decoded as UTF-16 little-endian, up to the first NUL, where the name ends.
-        Dim strWork As String = System.Text.Encoding.Unicode.GetString(bytSdName).Split(ChrW(0))(0)
+        ' Decoded as UTF-16 little-endian.
+        Dim strWork As String = System.Text.Encoding.Unicode.GetString(bytSdName)
 
         Dim strVal As String
         PrSubGetSetup_SdName = strWork
 
         If strWork <> Nothing Then
-            ' Characters are filtered only when the text contains CRLF; CR, LF, NUL and '?' (code
-            ' 63) are then dropped. Without CRLF the text is returned unfiltered, and Trim removes
-            ' only spaces.
-            If strWork.IndexOf(vbCrLf) >= 0 Then
+            ' The field is NUL padded: CR, LF, NUL and '?' (code 63, also the odd 501st byte)
+            ' are dropped, so the name is left without its padding.
+            If strWork.IndexOf(vbNullChar) >= 0 Then
                 PrSubGetSetup_SdName = Nothing
                 For ii = 0 To strWork.Length - 1
                     strVal = strWork.Substring(ii, 1)
