@@ -31,6 +31,7 @@ Public Class PlaybackTests
         CardMaker.Write(root, 3)
         root &= "\"
         Dim f As New Frm_Main()
+        DirectCast(Helpers.Field(f, "Timer_View"), Timer).Enabled = False    'as Frm_Main_Load does
         'The view timers (Timer_View is on from the designer until Load) must not tick into later tests.
         AddHandler f.Disposed, Sub() Array.ForEach({"Timer_View", "Timer_Draw"}, Sub(t) DirectCast(Helpers.Field(f, t), Timer).Enabled = False)
         Helpers.CallPrivate(f, "PrSubSetCtrls")

@@ -31,6 +31,7 @@ Public Class SaveTests
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Helpers.DisposeDefaultMain()
         For Each d In Dirs : Directory.Delete(d, True) : Next
     End Sub
 
@@ -116,6 +117,7 @@ Public Class SaveTests
     Private Shared Function BuildClip(card As String) As Frm_Main
         CardMaker.Write(card, 3)
         Dim f As New Frm_Main()
+        DirectCast(Helpers.Field(f, "Timer_View"), Timer).Enabled = False    'as Frm_Main_Load does
         Helpers.CallPrivate(f, "PrSubSetCtrls")
         OpenCard(f, card)
         Dim sys As ValueType = Helpers.Field(Avi, "Sys")

@@ -15,4 +15,13 @@ Public Module Helpers
         Return t.GetMethod(name, AnyMember).Invoke(If(TypeOf target Is Type, Nothing, target), args)
     End Function
 
+    'frmMakeLog and FrmConfig_PC read the default Frm_Main. Its view timer is on from the designer
+    'until Load, so it must not stay to tick into later tests.
+    Public Sub DisposeDefaultMain()
+        Dim main As Form = Field(CallPrivate(GetType(PRO4View.Frm_Main).Assembly.GetType("PRO4View.My.MyProject"), "get_Forms"), "m_Frm_Main")
+        If main Is Nothing Then Return
+        DirectCast(Field(main, "Timer_View"), Timer).Enabled = False
+        main.Dispose()
+    End Sub
+
 End Module
