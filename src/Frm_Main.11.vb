@@ -200,8 +200,8 @@ Partial Public Class Frm_Main
         Dim strFile = PrSubBrowserGetPath(edge)
 
         ' isfv_op.html is the placeholder page, so the close button is shown only over a map page
-        ' in a visible browser.
-        If strFile <> "isfv_op.html" Then
+        ' in a visible browser. A browser with no page (Nothing: no engine under Mono) shows no map.
+        If strFile <> "isfv_op.html" AndAlso strFile IsNot Nothing Then
             If PrSubBrowserVisibleGet(edge) Then
                 PicGmpClose.Visible = True
             End If
@@ -251,7 +251,7 @@ Partial Public Class Frm_Main
                 Call PrFncMkGmapHtml_Ctrl2()
             End If
         Else
-            If PrSubBrowserGetPath(edge) <> "isfv_op.html" Then
+            If PrSubBrowserGetPath(edge) <> "isfv_op.html" AndAlso PrSubBrowserGetPath(edge) IsNot Nothing Then
                 PicGmpClose.Visible = True
                 Call PrFncMkGmapHtml_Ctrl()
             End If
