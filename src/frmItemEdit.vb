@@ -155,11 +155,11 @@ Public Class frmItemEdit
         End If
 
         'シートオブジェクト破棄
-        If Runtime.InteropServices.Marshal.ReleaseComObject(xlSheet) <> 0 Then _
+        If Runtime.InteropServices.Marshal.IsComObject(xlSheet) AndAlso Runtime.InteropServices.Marshal.ReleaseComObject(xlSheet) <> 0 Then _
             Runtime.InteropServices.Marshal.FinalReleaseComObject(xlSheet)
 
         'シートコレクション破棄
-        If Runtime.InteropServices.Marshal.ReleaseComObject(xlSheets) <> 0 Then _
+        If Runtime.InteropServices.Marshal.IsComObject(xlSheets) AndAlso Runtime.InteropServices.Marshal.ReleaseComObject(xlSheets) <> 0 Then _
             Runtime.InteropServices.Marshal.FinalReleaseComObject(xlSheets)
         xlSheet = Nothing
         xlSheets = Nothing
@@ -168,11 +168,11 @@ Public Class frmItemEdit
         ' still held keeps the Excel process alive.
         xlBook.Close() 'Bookを閉じる
         'ブックオブジェクト破棄
-        If Runtime.InteropServices.Marshal.ReleaseComObject(xlBook) <> 0 Then _
+        If Runtime.InteropServices.Marshal.IsComObject(xlBook) AndAlso Runtime.InteropServices.Marshal.ReleaseComObject(xlBook) <> 0 Then _
             Runtime.InteropServices.Marshal.FinalReleaseComObject(xlBook)
 
         'ブックコレクション破棄
-        If Runtime.InteropServices.Marshal.ReleaseComObject(xlBooks) <> 0 Then _
+        If Runtime.InteropServices.Marshal.IsComObject(xlBooks) AndAlso Runtime.InteropServices.Marshal.ReleaseComObject(xlBooks) <> 0 Then _
             Runtime.InteropServices.Marshal.FinalReleaseComObject(xlBooks)
         xlBook = Nothing
         xlBooks = Nothing
@@ -180,7 +180,7 @@ Public Class frmItemEdit
         xlApp.Quit() 'Excelを終了
 
         'アプリケーションオブジェクト破棄
-        If Runtime.InteropServices.Marshal.ReleaseComObject(xlApp) <> 0 Then _
+        If Runtime.InteropServices.Marshal.IsComObject(xlApp) AndAlso Runtime.InteropServices.Marshal.ReleaseComObject(xlApp) <> 0 Then _
             Runtime.InteropServices.Marshal.FinalReleaseComObject(xlApp)
         xlApp = Nothing
 
@@ -211,7 +211,7 @@ Public Class frmItemEdit
             i = i + 1
             ReDim Preserve strData(i)
         Loop
-        i = System.Runtime.InteropServices.Marshal.ReleaseComObject(objCell)
+        i = If(System.Runtime.InteropServices.Marshal.IsComObject(objCell), System.Runtime.InteropServices.Marshal.ReleaseComObject(objCell), 0)
         If i <> 0 Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(objCell)
         objCell = Nothing
 
@@ -245,7 +245,7 @@ Public Class frmItemEdit
             xlSheet.Cells(2, 3).Value() = frmMakeLog.gstrCorporate
         End If
 
-        ii = System.Runtime.InteropServices.Marshal.ReleaseComObject(objCell)
+        ii = If(System.Runtime.InteropServices.Marshal.IsComObject(objCell), System.Runtime.InteropServices.Marshal.ReleaseComObject(objCell), 0)
         If ii <> 0 Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(objCell)
         objCell = Nothing
     End Sub

@@ -642,19 +642,19 @@ Public Class frmMakeLog
         End If
         ' ReleaseComObject returns the remaining reference count; any remainder is dropped with
         ' FinalReleaseComObject.
-        If Marshal.ReleaseComObject(xlSheet) <> 0 Then Marshal.FinalReleaseComObject(xlSheet)
-        If Marshal.ReleaseComObject(xlSheets) <> 0 Then Marshal.FinalReleaseComObject(xlSheets)
+        If Marshal.IsComObject(xlSheet) AndAlso Marshal.ReleaseComObject(xlSheet) <> 0 Then Marshal.FinalReleaseComObject(xlSheet)
+        If Marshal.IsComObject(xlSheets) AndAlso Marshal.ReleaseComObject(xlSheets) <> 0 Then Marshal.FinalReleaseComObject(xlSheets)
         xlSheet = Nothing
         xlSheets = Nothing
         xlBook.Close()
-        If Marshal.ReleaseComObject(xlBook) <> 0 Then Marshal.FinalReleaseComObject(xlBook)
-        If Marshal.ReleaseComObject(xlBooks) <> 0 Then Marshal.FinalReleaseComObject(xlBooks)
+        If Marshal.IsComObject(xlBook) AndAlso Marshal.ReleaseComObject(xlBook) <> 0 Then Marshal.FinalReleaseComObject(xlBook)
+        If Marshal.IsComObject(xlBooks) AndAlso Marshal.ReleaseComObject(xlBooks) <> 0 Then Marshal.FinalReleaseComObject(xlBooks)
         xlBook = Nothing
         xlBooks = Nothing
         xlApp.Quit()
         xlApp.DisplayAlerts = True
 
-        If Marshal.ReleaseComObject(xlApp) <> 0 Then Marshal.FinalReleaseComObject(xlApp)
+        If Marshal.IsComObject(xlApp) AndAlso Marshal.ReleaseComObject(xlApp) <> 0 Then Marshal.FinalReleaseComObject(xlApp)
         xlApp = Nothing
         ' Collects wrappers not released explicitly, such as those from Cells and Range calls, so
         ' the Excel process can end.
@@ -717,11 +717,11 @@ Public Class frmMakeLog
             intRow = intRow + 1
             ReDim Preserve strCell(intRow)
         Loop
-        i = Marshal.ReleaseComObject(objTarget)
+        i = If(Marshal.IsComObject(objTarget), Marshal.ReleaseComObject(objTarget), 0)
         If i <> 0 Then
             Marshal.FinalReleaseComObject(objTarget)
         End If
-        i = Marshal.ReleaseComObject(objZiem)
+        i = If(Marshal.IsComObject(objZiem), Marshal.ReleaseComObject(objZiem), 0)
         If i <> 0 Then
             Marshal.FinalReleaseComObject(objZiem)
         End If
@@ -745,7 +745,7 @@ Public Class frmMakeLog
 
             xlSheet.Cells(2, 3).Value = gstrCorporate
         End If
-        If Marshal.ReleaseComObject(objZiem) <> 0 Then Marshal.FinalReleaseComObject(objZiem)
+        If Marshal.IsComObject(objZiem) AndAlso Marshal.ReleaseComObject(objZiem) <> 0 Then Marshal.FinalReleaseComObject(objZiem)
         objZiem = Nothing
     End Sub
     Private Sub PrSubXlsSet_Report()
@@ -1285,8 +1285,8 @@ Public Class frmMakeLog
         Else
             objInterior.ColorIndex = -4142
         End If
-        If Marshal.ReleaseComObject(objInterior) <> 0 Then Marshal.FinalReleaseComObject(objInterior)
-        If Marshal.ReleaseComObject(XlsCelll) <> 0 Then Marshal.FinalReleaseComObject(XlsCelll)
+        If Marshal.IsComObject(objInterior) AndAlso Marshal.ReleaseComObject(objInterior) <> 0 Then Marshal.FinalReleaseComObject(objInterior)
+        If Marshal.IsComObject(XlsCelll) AndAlso Marshal.ReleaseComObject(XlsCelll) <> 0 Then Marshal.FinalReleaseComObject(XlsCelll)
         objInterior = Nothing
         XlsCelll = Nothing
     End Sub
@@ -1372,7 +1372,7 @@ Public Class frmMakeLog
         ' The leading apostrophe keeps "1 / 3" as text in Excel. The page number is start\20 + 1.
         xlSheet.Range("AZ48").Value = "'" + (pintStartNo \ 20 + 1).ToString + " / " + pintPage.ToString                              'ページ
 
-        If Marshal.ReleaseComObject(objTarget) <> 0 Then Marshal.FinalReleaseComObject(objTarget)
+        If Marshal.IsComObject(objTarget) AndAlso Marshal.ReleaseComObject(objTarget) <> 0 Then Marshal.FinalReleaseComObject(objTarget)
         objTarget = Nothing
     End Sub
 End Class
