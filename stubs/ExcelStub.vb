@@ -192,7 +192,8 @@ Public Class ExcelRangeStub
             If value Is Nothing Then
                 cell.SetBlank()
             ElseIf TypeOf value Is String Then
-                cell.SetCellValue(CStr(value))
+                ' As in Excel, a leading apostrophe only marks the rest as text.
+                cell.SetCellValue(If(CStr(value).StartsWith("'"), CStr(value).Substring(1), CStr(value)))
             ElseIf TypeOf value Is Date Then
                 cell.SetCellValue(CDate(value))
             Else
