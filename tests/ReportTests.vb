@@ -1,7 +1,3 @@
-' Forms built on two threads at once crash Mono's font code (fontconfig/Pango), so the test
-' classes run one after another.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>The daily report (日報): frmMakeLog reads a card's trips, fills its grid and writes the
 ''' workbook through Excel (here the stand-in on NPOI); frmItemEdit keeps the lists in 設定.</summary>
 Public Class ReportTests
