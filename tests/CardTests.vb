@@ -28,6 +28,7 @@ Public Class CardTests
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Helpers.DisposeDefaultMain()    'FrmID_Load centres the box on it
         For Each d In made : Directory.Delete(d, True) : Next
     End Sub
 

@@ -51,11 +51,17 @@ Public Class PlaybackTests
         Next
         Helpers.CallPrivate(f, "PrSubMakeResourceData", temp & "ApTemp\", "NowLoading.jpg")
         Dim h = f.Handle
+        'No worker job yet, as at the program's start: with one, PuSubReadSystemFile would refresh
+        'the default Frm_Main (a second form whose view timer ticks with no clip data).
+        Mdl.GetField("mBGW_Status").SetValue(Nothing, 0)
         Helpers.CallPrivate(Mdl, "PuSubReadSystemFile", 0)
         Helpers.CallPrivate(f, "PrSubMakeDspData_Ini", 0)
         Helpers.CallPrivate(f, "PrSubMakeDspData", 0, 6)
         Helpers.CallPrivate(f, "PrSubSetMenuClear")
         Helpers.CallPrivate(f, "PrSubDspMenu", 0)
+        'Timer_Status_Tick turns the view timer on again once the card is read, on this thread (the
+        'worker's later Enabled = True then changes nothing).
+        DirectCast(Helpers.Field(f, "Timer_View"), Timer).Enabled = True
         Return f
     End Function
 

@@ -127,6 +127,7 @@ Public Class SaveTests
         Assert.True(Helpers.CallPrivate(f, "PrFncCheckSystemFiles", New Object() {0UI}))
         Directory.CreateDirectory(Path.Combine(card, "prov", "ApTemp", "Al"))
         Dim h = f.Handle
+        SetModule("mBGW_Status", 0)     'no worker job yet, as at the program's start (see PlaybackTests)
         Helpers.CallPrivate(Avi, "PuSubReadSystemFile", 0)
         Helpers.CallPrivate(f, "PrSubMakeDspData_Ini", 0)
         Helpers.CallPrivate(f, "PrSubMakeDspData", 0, 6)
