@@ -57,10 +57,7 @@ Public Class CardTests
 
             Dim temp = Path.GetDirectoryName(root.TrimEnd("\"c)) & "\prov\"
             SetSys("strTempDir", temp)
-            For Each d In {"Al", "Sw", "Ev", "Sp", "Pa", "Pe"}
-                Directory.CreateDirectory(temp & "ApTemp\" & d)
-            Next
-            Helpers.CallPrivate(f, "PrSubMakeResourceData", temp & "ApTemp\", "NowLoading.jpg")
+            Helpers.MakeApTemp(f, temp)
             Dim h = f.Handle 'PrSubMakeDspData hands each frame grab to the form through Invoke
             Helpers.CallPrivate(Mdl, "PuSubReadSystemFile", 0)
             Assert.Equal(3, SysOf("intCountChapter"))

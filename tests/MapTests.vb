@@ -40,10 +40,7 @@ Public Class MapTests
         Assert.True(Helpers.CallPrivate(f, "PrFncCheckSystemFiles", New Object() {0UI}))
         Dim temp = Path.GetDirectoryName(card) & "\prov\"
         SetSys("strTempDir", temp)
-        For Each d In {"Al", "Sw", "Ev", "Sp", "Pa", "Pe"}
-            Directory.CreateDirectory(temp & "ApTemp\" & d)
-        Next
-        Helpers.CallPrivate(f, "PrSubMakeResourceData", temp & "ApTemp\", "NowLoading.jpg")
+        Helpers.MakeApTemp(f, temp)
         Dim h = f.Handle
         Mdl.GetMethod("PuSubReadSystemFile").Invoke(Nothing, {0})
         Helpers.CallPrivate(f, "PrSubMakeDspData_Ini", 0)

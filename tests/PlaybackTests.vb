@@ -46,10 +46,7 @@ Public Class PlaybackTests
         Assert.True(Helpers.CallPrivate(f, "PrFncCheckSystemFiles", New Object() {0UI}))
         Dim temp = Path.GetDirectoryName(root.TrimEnd("\"c)) & "\prov\"
         SetSys("strTempDir", temp)
-        For Each d In {"Al", "Sw", "Ev", "Sp", "Pa", "Pe"}
-            Directory.CreateDirectory(temp & "ApTemp\" & d)
-        Next
-        Helpers.CallPrivate(f, "PrSubMakeResourceData", temp & "ApTemp\", "NowLoading.jpg")
+        Helpers.MakeApTemp(f, temp)
         Dim h = f.Handle
         'No worker job yet, as at the program's start: with one, PuSubReadSystemFile would refresh
         'the default Frm_Main (a second form whose view timer ticks with no clip data).

@@ -15,6 +15,14 @@ Public Module Helpers
         Return t.GetMethod(name, AnyMember).Invoke(If(TypeOf target Is Type, Nothing, target), args)
     End Function
 
+    'The ApTemp folders of the temp folder, with the NowLoading placeholder, as the start makes them.
+    Public Sub MakeApTemp(f As Object, temp As String)
+        For Each d In {"Al", "Sw", "Ev", "Sp", "Pa", "Pe"}
+            Directory.CreateDirectory(temp & "ApTemp\" & d)
+        Next
+        CallPrivate(f, "PrSubMakeResourceData", temp & "ApTemp\", "NowLoading.jpg")
+    End Sub
+
     'frmMakeLog and FrmConfig_PC read the default Frm_Main. Its view timer is on from the designer
     'until Load, so it must not stay to tick into later tests.
     Public Sub DisposeDefaultMain()
