@@ -18,11 +18,11 @@ Partial Public Class Frm_Main
 
     'ビデオメモリ書き込みON時にgoogleMAP表示を行うか(0:Noマップ表示,1:マップ表示あり)
 
-    Private Const DEF_IMG_FWFAST_ACT As String = "FwFast.png"
+    Private Const DEF_IMG_FWFAST_ACT As String = "fw_fast.png"
     Private Const DEF_IMG_FWSLOW_ACT As String = "FwSlow.png"
-    Private Const DEF_IMG_RESTART_ACT As String = "Return.png"
-    Private Const DEF_IMG_DSPSWAP_ACT As String = "Dsp_Swap_on.png"
-    Private Const DEF_IMG_AVIOUT_ACT As String = "avi_out.png"
+    Private Const DEF_IMG_RESTART_ACT As String = "ReStart.png"
+    Private Const DEF_IMG_DSPSWAP_ACT As String = "dsp_swap.png"
+    Private Const DEF_IMG_AVIOUT_ACT As String = "AVIOut.png"
 
     Private Sub PrSubBGW_DoWork_Avi(ByVal pWorker As BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs)
         Dim intFailFlg As Integer

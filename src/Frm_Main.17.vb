@@ -7,7 +7,7 @@ Partial Public Class Frm_Main
     Inherits System.Windows.Forms.Form
 
 #Region "メニューボタン押下で表示イメージの変更"
-    Private Const DEF_IMG_SETTING_INA As String = "setting30.png"
+    Private Const DEF_IMG_SETTING_INA As String = "setting_gy.png"
 #End Region
 
 

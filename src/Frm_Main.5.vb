@@ -7,7 +7,7 @@ Partial Public Class Frm_Main
 
 
     Private Const DEF_IMG_PAUSE_ACT As String = "Pause.png"
-    Private Const DEF_IMG_CSVOUT_ACT As String = "csv.png"
+    Private Const DEF_IMG_CSVOUT_ACT As String = "CSVOut.png"
     Private Const DEF_IMG_SETTING_ACT As String = "setting.png"
 
 

@@ -38,31 +38,31 @@ Partial Public Class Frm_Main
    Const DEF_UOF_Pr4_LOGADR = &H7C00
 
    ''' <summary>
-   ''' Each inactive image name is the active name with 30 added before the extension. Pause has no
-   ''' inactive image, and the swap pair uses _on and _off instead.
+   ''' Each inactive image name is the active name with Gray added before the extension; the fast,
+   ''' swap and setting images add _gy instead. The code sets no inactive Pause image.
    ''' </summary>
    Const DEF_IMG_PLAY_ACT = "Play.png"
-   Const DEF_IMG_PLAY_INA = "Play30.png"
-   Const DEF_IMG_FORE_ACT = "Forw_ch.png"
-   Const DEF_IMG_FORE_INA = "Forw_ch30.png"
-   Const DEF_IMG_BACK_ACT = "Back_ch.png"
-   Const DEF_IMG_BACK_INA = "Back_ch30.png"
-   Const DEF_IMG_FWFAST_INA = "FwFast30.png"
-   Const DEF_IMG_FWSLOW_INA = "FwSlow30.png"
+   Const DEF_IMG_PLAY_INA = "PlayGray.png"
+   Const DEF_IMG_FORE_ACT = "Fore.png"
+   Const DEF_IMG_FORE_INA = "ForeGray.png"
+   Const DEF_IMG_BACK_ACT = "Back.png"
+   Const DEF_IMG_BACK_INA = "BackGray.png"
+   Const DEF_IMG_FWFAST_INA = "fw_fast_gy.png"
+   Const DEF_IMG_FWSLOW_INA = "FwSlowGray.png"
 
-   Const DEF_IMG_RESTART_INA = "Return30.png"
+   Const DEF_IMG_RESTART_INA = "ReStartGray.png"
 
    Const DEF_IMG_MENU_ACT = "Menu.png"
-   Const DEF_IMG_MENU_INA = "Menu30.png"
+   Const DEF_IMG_MENU_INA = "MenuGray.png"
 
-   Const DEF_IMG_DSPSWAP_INA = "Dsp_Swap_off.png"
+   Const DEF_IMG_DSPSWAP_INA = "dsp_swap_gy.png"
 
-   Const DEF_IMG_JPGOUT_ACT = "jpg_out.png"
-   Const DEF_IMG_JPGOUT_INA = "jpg_out30.png"
+   Const DEF_IMG_JPGOUT_ACT = "JPGOut.png"
+   Const DEF_IMG_JPGOUT_INA = "JPGOutGray.png"
 
-   Const DEF_IMG_AVIOUT_INA = "avi_out30.png"
+   Const DEF_IMG_AVIOUT_INA = "AVIOutGray.png"
 
-   Const DEF_IMG_CSVOUT_INA = "csv30.png"
+   Const DEF_IMG_CSVOUT_INA = "CSVOutGray.png"
 
    Const DEF_NAME_GMAPINI = "GMapInfo.dat"   'Googlemaps用ini
 

@@ -199,4 +199,24 @@ Public Class PlaybackTests
         End Using
     End Sub
 
+    'Every play-bar button names an image of its list by the key the code sets, in the list view
+    'and while a clip plays.
+    <Fact>
+    Public Sub PlayBarButtonsShowImagesOfTheirList()
+        Dim buttons = {"Btn_Play", "Btn_Fore", "Btn_Back", "Btn_BSlw", "Btn_FSlw", "Btn_ReStart", "Btn_MkJpg", "BtnMkData", "Btn_Menu", "Btn_Swap", "Btn_Setting"}
+        Using f = ListedCard()
+            Dim status As ToolStripStatusLabel = Helpers.Field(f, "SBLbl_Status")
+            For Each playing In {False, True}
+                If playing Then
+                    Helpers.CallPrivate(f, "PictBoxs_Click", DirectCast(Helpers.Field(f, "PictBoxs"), PictureBox())(2), EventArgs.Empty)
+                    Assert.True(Pump(Function() status.Text = "再生中"), status.Text)
+                End If
+                For Each name In buttons
+                    Dim b As Button = Helpers.Field(f, name)
+                    Assert.True(b.ImageList.Images.Keys.Contains(b.ImageKey), name & " " & b.ImageKey)
+                Next
+            Next
+        End Using
+    End Sub
+
 End Class

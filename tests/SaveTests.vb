@@ -154,7 +154,7 @@ Public Class SaveTests
             g.OpenFile(SavePath() & "20240517102000_0_0.avi")
             g.Pause()
             f.GetType().GetField("mintGraphState", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, 1)
-            CType(Helpers.Field(f, "Btn_MkJpg"), Button).ImageKey = "jpg_out.png"
+            CType(Helpers.Field(f, "Btn_MkJpg"), Button).ImageKey = "JPGOut.png"
             For Each c In {Color.Blue, Color.Red}
                 g.CurrentPosition = If(c = Color.Blue, 1.0, 1.1)
                 Dim before = Directory.GetFiles(desk, "*.jpg")
