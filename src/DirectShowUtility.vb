@@ -111,6 +111,7 @@ Public Module DirectShowUtility
 		''' </summary>
 		''' <remarks></remarks>
 		Public Sub Dispose() Implements IDisposable.Dispose
+			mParentControl = Nothing
 			Destroy()
 			GC.SuppressFinalize(Me)
 		End Sub
@@ -590,20 +591,20 @@ Public Module DirectShowUtility
 						rect.Width = vSize.Width
 						rect.Height = vSize.Height
 					Case AdjustTypeValue.KeepAspectRate
-						' The video's own ratio only picks which side of the parent is filled. The
-						' box drawn is always 16:9, with 16 pixels trimmed from the width or 9
+						' The video's own ratio picks which side of the parent is filled, and the
+						' box drawn keeps that ratio, with 16 pixels trimmed from the width or 9
 						' from the height. Example: a 640x480 video in a 1000x500 parent gives
-						' height 491, width CInt(872.9) - 16 = 857, and position (71, 4). Both
+						' height 491, width CInt(654.7) = 655, and position (172, 4). Both
 						' divisions are floating point, so a zero parent height gives infinity
 						' instead of an exception.
 						If vSize.Width / vSize.Height < pSize.Width / pSize.Height Then
 							' 親ウィンドウの方が横長
 							rect.Height = pSize.Height - 9
-							rect.Width = CInt(16 * rect.Height / 9) - 16
+							rect.Width = CInt(rect.Height * (vSize.Width / vSize.Height))
 						Else
 							' 親ウィンドウの方が縦長
 							rect.Width = pSize.Width - 16
-							rect.Height = CInt(9 * rect.Width / 16) - 9
+							rect.Height = CInt(rect.Width * (vSize.Height / vSize.Width))
 						End If
 						rect.X = (pSize.Width - rect.Width) \ 2
 						rect.Y = (pSize.Height - rect.Height) \ 2
@@ -676,11 +677,11 @@ Public Module DirectShowUtility
 					If vSize.Width / vSize.Height < pSize.Width / pSize.Height Then
 						' 親ウィンドウの方が横長
 						rect.Height = pSize.Height - 9
-						rect.Width = CInt(16 * rect.Height / 9) - 16
+						rect.Width = CInt(rect.Height * (vSize.Width / vSize.Height))
 					Else
 						' 親ウィンドウの方が縦長
 						rect.Width = pSize.Width - 16
-						rect.Height = CInt(9 * rect.Width / 16) - 9
+						rect.Height = CInt(rect.Width * (vSize.Height / vSize.Width))
 					End If
 					rect.X = (pSize.Width - rect.Width) \ 2
 					rect.Y = (pSize.Height - rect.Height) \ 2
@@ -717,7 +718,7 @@ Public Module DirectShowUtility
 		''' <param name="Value">輝度</param>
 		''' <remarks></remarks>
 		Public Sub Brightness(ByVal Value As Integer)
-			IAMVideoProcAmp.Set(VideoProcAmpProperty.VideoProcAmp_Brightness, Value, VideoProcAmpFlags.VideoProcAmp_Flags_Auto)
+			IAMVideoProcAmp.Set(VideoProcAmpProperty.VideoProcAmp_Brightness, Value, VideoProcAmpFlags.VideoProcAmp_Flags_Manual)
 		End Sub
 
 	End Class
