@@ -403,7 +403,7 @@ Friend Class FrmConfig
         Else
             strSDNA = mMidB(txtSdName.Text, 0, DEF_UOF_SRECON)
             bytSet = UnicodeEncoding.Unicode.GetBytes(strSDNA)
-            If System.Text.Encoding.Unicode.GetString(bytSet, 0, DEF_UOF_SRECON).Length = System.Text.Encoding.Unicode.GetString(bytSet, 0, DEF_UOF_SRECON).Length Then strSDNA = mMidB(txtSdName.Text, 0, DEF_UOF_RECFLM)
+            If Not txtSdName.Text.StartsWith(strSDNA, StringComparison.Ordinal) Then strSDNA = mMidB(txtSdName.Text, 0, DEF_UOF_RECFLM)
             bytSet = UnicodeEncoding.Unicode.GetBytes(strSDNA)
         End If
         BlockCopy(bytSet, 0, bytSetUp_Update, DEF_UOF_SDNADR, bytSet.Length)
@@ -474,6 +474,7 @@ Friend Class FrmConfig
     ''' </summary>
     Private Sub RadioButs_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim iba As Integer
+        Dim blnAlmSet As Boolean = False
         For iba = 0 To RadioButs.Length - 1
             If RadioButs(iba).Equals(sender) Then
                 If RadioButs(iba).Checked Then
@@ -484,6 +485,7 @@ Friend Class FrmConfig
                             ComboBox1.Enabled = True
                         ElseIf iba = 4 Then
                             If ChkButs(4).Checked = False Then
+                                blnAlmSet = True
                                 ChkButs(4).Checked = True
                                 CmbBoxs(4).SelectedIndex = 10
                                 CmbBoxs(4).Enabled = True
@@ -548,6 +550,7 @@ Friend Class FrmConfig
                     RadioButs(iba).ForeColor = Color.Gray
                 End If
                 If iba = 2 Then ComboBox1.Enabled = False
+                If blnAlmSet Then CmbBoxs(4).SelectedIndex = 0
             End If
         End If
     End Sub
@@ -869,17 +872,17 @@ Friend Class FrmConfig
             bytRes = File.ReadAllBytes(Sys.strRootDir & "setup.dat")
             ' setup.dat is split at &H1A00, &H1C00 and &H4200, and each part keeps its sum in its
             ' last four bytes. A mismatch in any of the first three returns a zero-filled array of
-            ' &H1A01 bytes instead of the file.
+            ' &H4400 bytes instead of the file.
             If PuFncAddSum(bytRes, 0, DEF_UOF_PASADR - 4S) <> BitConverter.ToUInt32(bytRes, DEF_UOF_PASADR - 4S) Then
-                ReDim bytSet(DEF_UOF_PASADR)
+                ReDim bytSet(DEF_UOF_SDNADR + &H1FFS)
                 Return bytSet
             Else
                 If PuFncAddSum(bytRes, DEF_UOF_PASADR, DEF_UOF_LOGADR - 4S) <> BitConverter.ToUInt32(bytRes, DEF_UOF_LOGADR - 4S) Then
-                    ReDim bytSet(DEF_UOF_PASADR)
+                    ReDim bytSet(DEF_UOF_SDNADR + &H1FFS)
                     Return bytSet
                 Else
                     If PuFncAddSum(bytRes, DEF_UOF_LOGADR, DEF_UOF_SDNADR - 4S) <> BitConverter.ToUInt32(bytRes, DEF_UOF_SDNADR - 4S) Then
-                        ReDim bytSet(DEF_UOF_PASADR)
+                        ReDim bytSet(DEF_UOF_SDNADR + &H1FFS)
                         Return bytSet
                     End If
 
@@ -905,9 +908,8 @@ Friend Class FrmConfig
             BlockCopy(bytRes, iFrom, bytSet, 0, iTo - iFrom + 1)
             Return bytSet
         Catch exc As Exception
-            ReDim bytSet(DEF_UOF_PASADR)
+            ReDim bytSet(DEF_UOF_SDNADR + &H1FFS)
             PrFncReadSetupData = bytSet
-            End
         End Try
     End Function
 
@@ -990,6 +992,7 @@ Friend Class FrmConfig
 
                         ' Desktop copies may not exist yet. Their attributes are touched only when
                         ' they do, and WriteAllBytes creates them otherwise.
+                        Try
                         If System.IO.File.Exists(fpath) Then
                             Dim attribute As FileAttributes = System.IO.File.GetAttributes(fpath)
                             attribute = attribute And (Not FileAttributes.ReadOnly)
@@ -1011,6 +1014,8 @@ Friend Class FrmConfig
                         File.SetAttributes(fpath, attribute2)
                         File.SetAttributes(fpathB, attributeB2)
                         PrFncWriteSetupData_DeskTop = True
+                        Catch exc As Exception
+                        End Try
 
                     End If
                 End If
