@@ -330,10 +330,10 @@ Friend Class FrmConfig_PC
                 ' name is found.
                 If Dir(strDstPath, vbDirectory) <> vbNullString Then                                                            '保存ファイル名（フォルダ）が既に存在している場合
                     intFolderNo = 0
+                    Dim strBasePath As String = strDstPath
                     Do
                         intFolderNo = intFolderNo + 1
-                        strDstPath = CStr(folderBrowser.SelectedPath) & "\" & _
-                                strOutPath & Sys.strAllTitle(Sys.MkAvi.intArrayNo).Substring(0, 14) & "(" & intFolderNo.ToString & ")"
+                        strDstPath = strBasePath & "(" & intFolderNo.ToString & ")"
                     Loop While Dir(strDstPath, vbDirectory) <> vbNullString
                 End If
 
@@ -406,7 +406,9 @@ Friend Class FrmConfig_PC
         Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(canvas)
 
         '背景色で塗りつぶし
-        g.FillRectangle(New System.Drawing.SolidBrush(System.Drawing.Color.White), 0, 0, w, h)
+        Using brush As New System.Drawing.SolidBrush(System.Drawing.Color.White)
+            g.FillRectangle(brush, 0, 0, w, h)
+        End Using
 
         'サムネイルの一番長い部分がWかHにピッタリ等しくなる倍率を求める
         Dim scale As Double = Math.Min(CDbl(w) / CDbl(image.Width), CDbl(h) / CDbl(image.Height))
