@@ -209,7 +209,7 @@ Partial Friend Class FrmConfig_Pr4
         Else
             ComboBox2.SelectedIndex = 0
         End If
-        If pbytdata(DEF_UOF_RECFLM) > 0 Then                    '録画フレームレート
+        If pbytdata(DEF_UOF_RECFLM) > 1 Then                    '録画フレームレート
             ComboBox9.SelectedIndex = pbytdata(DEF_UOF_RECFLM) - 2
         Else
             ComboBox9.SelectedIndex = 0
@@ -485,11 +485,7 @@ Partial Friend Class FrmConfig_Pr4
             strValue = mMidB(txtSdName.Text, 0, DEF_UOF_SRECON)
             '文字型に戻してから書庫名長を超えていないかを調べ
             bytWork = System.Text.Encoding.Unicode.GetBytes(strValue)
-            Dim strWork As String
-            Dim len As Integer
-            strWork = System.Text.Encoding.Unicode.GetString(bytWork, 0, DEF_UOF_SRECON)
-            len = System.Text.Encoding.Unicode.GetString(bytWork, 0, DEF_UOF_SRECON).Length
-            If strWork.Length = len Then
+            If Not txtSdName.Text.StartsWith(strValue, StringComparison.Ordinal) Then
                 strValue = mMidB(txtSdName.Text, 0, DEF_UOF_RECFLM)
             End If
             bytWork = System.Text.Encoding.Unicode.GetBytes(strValue)
@@ -618,6 +614,7 @@ Partial Friend Class FrmConfig_Pr4
     Private Sub RadioButs_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Dim intIndex As Integer
+        Dim blnAlmSet As Boolean = False
 
         '================================================
         'ラジオボタン(共通_イベント設定)
@@ -637,6 +634,7 @@ Partial Friend Class FrmConfig_Pr4
                             ComboBox1.Enabled = True
                         ElseIf intIndex = 4 Then
                             If ChkButs(4).Checked = False Then
+                                blnAlmSet = True
                                 ChkButs(4).Checked = True
                                 CmbBoxs(4).SelectedIndex = 10
                                 CmbBoxs(4).Enabled = True
@@ -768,6 +766,9 @@ Partial Friend Class FrmConfig_Pr4
             End If
             If intIndex = 2 Then                'OFFになるのは衝撃検知時
                 ComboBox1.Enabled = False
+            End If
+            If blnAlmSet Then
+                CmbBoxs(4).SelectedIndex = 0
             End If
         End If
 
