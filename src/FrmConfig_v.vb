@@ -507,6 +507,7 @@ Friend Class FrmConfig_v
             str = txtSdName.Text
         Else
             str = mMidB(txtSdName.Text, 0, &H20)
+            If Not txtSdName.Text.StartsWith(str, StringComparison.Ordinal) Then str = mMidB(txtSdName.Text, 0, &H1F)
         End If
         byt = System.Text.Encoding.Unicode.GetBytes(str)
         Buffer.BlockCopy(byt, 0, bytSetUp_Update, DEF_UOF_SDNADR, byt.Length)
@@ -569,6 +570,7 @@ Friend Class FrmConfig_v
 
     Private Sub RadioButs_Click(sender As Object, e As EventArgs)
         Dim ClickNo As Integer
+        Dim blnAlmSet As Boolean = False
         ' If the sender is not found or is not checked, the loop ends with ClickNo = 16, which
         ' skips the block below.
         For ClickNo = 0 To RadioButs.Length - 1
@@ -584,6 +586,7 @@ Friend Class FrmConfig_v
                             ' Turning the speed-over event On also turns on the speed alarm, at
                             ' index 10 (100km/h), if it was off.
                             If ChkButs(4).Checked = False Then
+                                blnAlmSet = True
                                 ChkButs(4).Checked = True
                                 CmbBoxs(4).SelectedIndex = 10
                                 CmbBoxs(4).Enabled = True
@@ -653,6 +656,9 @@ Friend Class FrmConfig_v
                 End If
                 If ClickNo = 2 Then
                     ComboBox1.Enabled = False
+                End If
+                If blnAlmSet Then
+                    CmbBoxs(4).SelectedIndex = 0
                 End If
             End If
 
@@ -974,18 +980,18 @@ Friend Class FrmConfig_v
         Try
             Dim buf() As Byte = IO.File.ReadAllBytes(Sys.strRootDir & "setup.dat")
 
-            ' Only the first three block sums are checked. A mismatch returns a zeroed 6657-byte
-            ' buffer instead of the file.
+            ' Only the first three block sums are checked. A mismatch returns a zeroed buffer of
+            ' the full file size instead of the file.
             If PuFncAddSum(buf, 0, DEF_UOF_PASADR - &H4 + 0) <> BitConverter.ToUInt32(buf, DEF_UOF_PASADR - &H4 + 0) Then
-                Return New Byte(6656) {} 'NG
+                Return New Byte(&H43FF) {} 'NG
             End If
 
             If PuFncAddSum(buf, DEF_UOF_PASADR, DEF_UOF_LOGADR - &H4 + 0) <> BitConverter.ToUInt32(buf, DEF_UOF_LOGADR - &H4 + 0) Then
-                Return New Byte(6656) {} 'NG
+                Return New Byte(&H43FF) {} 'NG
             End If
 
             If PuFncAddSum(buf, DEF_UOF_LOGADR, DEF_UOF_SDNADR - &H4 + 0) <> BitConverter.ToUInt32(buf, DEF_UOF_SDNADR - &H4 + 0) Then
-                Return New Byte(6656) {} 'NG
+                Return New Byte(&H43FF) {} 'NG
             End If
 
             Dim FrAdr, ToAdr As Integer
@@ -1008,9 +1014,7 @@ Friend Class FrmConfig_v
             Buffer.BlockCopy(buf, FrAdr, retByt, 0, ToAdr - FrAdr + 1)
             Return retByt
         Catch ex As Exception
-            ' End stops the whole application, so this return value is never used.
-            PrFncReadSetupData = New Byte(6656) {}
-            End
+            PrFncReadSetupData = New Byte(&H43FF) {}
         End Try
     End Function
 
@@ -1076,8 +1080,7 @@ Friend Class FrmConfig_v
 
 
     ''' <summary>
-    ''' Uses the same stamping as PrFncWriteSetupData. Exceptions are not caught here and reach
-    ''' FormClosing.
+    ''' Uses the same stamping as PrFncWriteSetupData. A failed file write returns False.
     ''' </summary>
     Private Function PrFncWriteSetupData_DeskTop(ByVal pbytData() As Byte) As Boolean
         PrFncWriteSetupData_DeskTop = False
@@ -1104,6 +1107,7 @@ Friend Class FrmConfig_v
 
         Dim savebuf(pbytData.Length - 1) As Byte
         Buffer.BlockCopy(pbytData, 0, savebuf, 0, pbytData.Length)
+        Try
         'デスクトップへ書く
         Dim defSetup As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "\setup.dat"
         Dim defSetup_b As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "\setup_b.dat"
@@ -1130,6 +1134,8 @@ Friend Class FrmConfig_v
         IO.File.SetAttributes(defSetup, pFileAttributes1)
         IO.File.SetAttributes(defSetup_b, pFileAttributes2)
         PrFncWriteSetupData_DeskTop = True
+        Catch
+        End Try
     End Function
 
 
