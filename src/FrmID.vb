@@ -8,7 +8,7 @@ Public Class FrmID
     Private Sub FrmID_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
 
         'マルチバイトをカット
-        If AscW(e.KeyChar) > 256 Then
+        If AscW(e.KeyChar) > 255 Then
             e.Handled = True : Exit Sub
             'ESC
         ElseIf CByte(AscW(e.KeyChar)) = &H1B Then
@@ -55,7 +55,7 @@ Public Class FrmID
 #Region "TextEvents"
     Private Sub TextBoxs_KeyPress(sender As Object, e As KeyPressEventArgs)
         ' シフト付与処理
-        If AscW(e.KeyChar) > 256 Then
+        If AscW(e.KeyChar) > 255 Then
             e.Handled = True : Exit Sub
             'BackSpace
         ElseIf CByte(AscW(e.KeyChar)) = &H8 Then
@@ -198,12 +198,14 @@ Public Class FrmID
         PrFncChkPassWord = Nothing
 
         For i = 0 To 3
-            If TextBoxs(i).Text >= "A" And TextBoxs(i).Text <= "Z" Then
+            If TextBoxs(i).Text.ToUpper() >= "A" And TextBoxs(i).Text.ToUpper() <= "Z" Then
                 ' Letters become 10 to 35 ("A" is 65 - 55 = 10, "Z" is 90 - 55 = 35) and digits
                 ' stay 0 to 9, so each position fits one byte without overlap.
-                intPwStr(i) = Asc(TextBoxs(i).Text) - 55
-            Else
+                intPwStr(i) = Asc(TextBoxs(i).Text.ToUpper()) - 55
+            ElseIf TextBoxs(i).Text >= "0" And TextBoxs(i).Text <= "9" Then
                 intPwStr(i) = TextBoxs(i).Text
+            Else
+                Exit Function
             End If
 
         Next
@@ -226,12 +228,14 @@ Public Class FrmID
         Dim intPwStr(0 To 3) As Byte
 
         For i = 0 To 3
-            If TextBoxs(i).Text >= "A" And TextBoxs(i).Text <= "Z" Then
+            If TextBoxs(i).Text.ToUpper() >= "A" And TextBoxs(i).Text.ToUpper() <= "Z" Then
                 ' This uses the same encoding as the check, so a stored code matches when the same
                 ' characters are typed.
-                intPwStr(i) = Asc(TextBoxs(i).Text) - 55
-            Else
+                intPwStr(i) = Asc(TextBoxs(i).Text.ToUpper()) - 55
+            ElseIf TextBoxs(i).Text >= "0" And TextBoxs(i).Text <= "9" Then
                 intPwStr(i) = TextBoxs(i).Text
+            Else
+                Exit Sub
             End If
 
         Next
