@@ -906,6 +906,8 @@ Partial Public Class Frm_Main
 
         fntTimeFont.Dispose()
         fntTimeFont = Nothing
+        fntTitleFont.Dispose()
+        fntTitleFont = Nothing
         penGrLine.Dispose()
         penGrLine = Nothing
 
