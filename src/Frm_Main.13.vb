@@ -332,8 +332,8 @@ Partial Public Class Frm_Main
             Exit Sub
         End If
 
-        ' The non-SmartDriveView2 header has 18 columns. Rows reach 18 only because each valid
-        ' timestamp supplies both a date column and a time column.
+        ' The non-SmartDriveView2 header has 18 columns. Rows reach 18 only because each timestamp,
+        ' or its placeholder, supplies both a date column and a time column.
         If My.Application.Info.AssemblyName = "SmartDriveView2" Then strTravelDataA = "電源ON時刻,電源OFF時刻,走行距離（km）,衝撃イベント回数,SWイベント回数" & vbCrLf Else strTravelDataA = "電源ON日付,電源ON時刻,電源OFF日付,電源OFF時刻,走行距離（km）,衝撃イベント回数,SWイベント回数,アイドリング時間,速度超過時間,速度超過回数,安全運転報知回数,最大速度,平均速度,眠気警報,姿勢崩れ警報,閉眼警報,脇見警報,DSM警報合計回数" & vbCrLf
         File.WriteAllText(pstrPath, strTravelDataA, encode)
 
@@ -361,14 +361,14 @@ Partial Public Class Frm_Main
                 ' and time columns.
                 strOnTime = BitConverter.ToInt16(pbytDat, iSDCardLogCnt + 2 + i * itempLogCnt).ToString("0000") & "/" & pbytDat(iSDCardLogCnt + 2 + i * itempLogCnt + 2).ToString("00") & "/" & pbytDat(iSDCardLogCnt + 2 + i * itempLogCnt + 3).ToString("00") & "," & pbytDat(iSDCardLogCnt + 2 + i * itempLogCnt + 4).ToString("00") & ":" & pbytDat(iSDCardLogCnt + 2 + i * itempLogCnt + 5).ToString("00") & ":" & pbytDat(iSDCardLogCnt + 2 + i * itempLogCnt + 6).ToString("00")
             Else
-                strOnTime = "時刻情報がありません"
+                strOnTime = "時刻情報がありません" & If(My.Application.Info.AssemblyName = "SmartDriveView2", "", ",")
             End If
 
             If iKm = 1 Then
                 If pbytDat(iSDCardLogCnt + 12 + i * itempLogCnt) = 2 Then
                     strOffTime = BitConverter.ToInt16(pbytDat, iSDCardLogCnt + 14 + i * itempLogCnt).ToString("0000") & "/" & pbytDat(iSDCardLogCnt + 14 + i * itempLogCnt + 2).ToString("00") & "/" & pbytDat(iSDCardLogCnt + 14 + i * itempLogCnt + 3).ToString("00") & "," & pbytDat(iSDCardLogCnt + 14 + i * itempLogCnt + 4).ToString("00") & ":" & pbytDat(iSDCardLogCnt + 14 + i * itempLogCnt + 5).ToString("00") & ":" & pbytDat(iSDCardLogCnt + 14 + i * itempLogCnt + 6).ToString("00")
                 Else
-                    strOffTime = "時刻情報がありません"
+                    strOffTime = "時刻情報がありません" & If(My.Application.Info.AssemblyName = "SmartDriveView2", "", ",")
                 End If
                 irecoffset = BitConverter.ToInt32(pbytDat, iSDCardLogCnt + 24 + i * itempLogCnt)
                 strKm = (irecoffset \ 1000).ToString & "." & ((irecoffset Mod 1000) \ 100).ToString
@@ -452,7 +452,7 @@ Partial Public Class Frm_Main
             End If
 
             If My.Application.Info.AssemblyName = "SmartDriveView2" Then
-                strTravelDataA = (strOnTime & "," & strOffTime & "," & strKm & "," & strCount3 & "," & strCount4) & vbCrLf
+                strTravelDataA = (Strings.Replace(strOnTime, ",", "  ") & "," & Strings.Replace(strOffTime, ",", "  ") & "," & strKm & "," & strCount3 & "," & strCount4) & vbCrLf
             Else
                 strTravelDataA = (strOnTime & "," & strOffTime & "," & strKm & "," & strCount3 & "," & strCount4 & "," & strOnTimeA & "," & strOffTimeA & "," & strCount1 & "," & strCount2 & "," & strSokudo_Max & "," & strSokudo_Ave & "," & strCount5 & "," & strCount6 & "," & strCount7 & "," & strCount8 & "," & strDsm) & vbCrLf
             End If
