@@ -252,12 +252,13 @@ Partial Public Class Frm_Main
         ' decimal digits, so 1234 gives 34.dat.
         Dim strFileName As String = Sys.strRootDir & CStr(Int(pFNo / POSITIONBIAS)) & "\" & CStr(Int(pFNo Mod 100)) & ".dat"
         Try
-            Dim fs As New System.IO.FileStream(strFileName, FileMode.Open, FileAccess.Read)
-            ' ReDim with 512 gives 513 bytes. Read may return fewer, and the tail then stays zero.
-            ' Any failure to open returns False.
-            ReDim bytData(512)
-            fs.Read(bytData, 0, bytData.Length)
-            fs.Close()
+            Using fs As New System.IO.FileStream(strFileName, FileMode.Open, FileAccess.Read)
+                ' ReDim with 512 gives 513 bytes. Read may return fewer, and the tail then stays zero.
+                ' Any failure to open returns False.
+                ReDim bytData(512)
+                fs.Read(bytData, 0, bytData.Length)
+                fs.Close()
+            End Using
         Catch ex As Exception
             Exit Function
         End Try
@@ -301,16 +302,17 @@ Partial Public Class Frm_Main
         Dim intSize As Integer
         Dim intAdr As Integer
         Try
-            Dim fs As New System.IO.FileStream(strFileName, FileMode.Open, FileAccess.Read)
-            If mintModel = 4 Then
-                intSize = 1024
-            Else
-                intSize = 512
-            End If
-            ReDim bytData(intSize)
-            fs.Seek(intStartAdr, SeekOrigin.Begin)
-            fs.Read(bytData, 0, bytData.Length)
-            fs.Close()
+            Using fs As New System.IO.FileStream(strFileName, FileMode.Open, FileAccess.Read)
+                If mintModel = 4 Then
+                    intSize = 1024
+                Else
+                    intSize = 512
+                End If
+                ReDim bytData(intSize)
+                fs.Seek(intStartAdr, SeekOrigin.Begin)
+                fs.Read(bytData, 0, bytData.Length)
+                fs.Close()
+            End Using
         Catch ex As Exception
             Exit Function
         End Try
@@ -439,11 +441,10 @@ Partial Public Class Frm_Main
         'ファイルがあるかを確認する
         If PuFncFileExist(strFileName) Then
             Try
-                ' A read failure on an existing file ends the whole application instead of
-                ' returning -1.
+                ' A read failure on an existing file returns -1.
                 bytData = System.IO.File.ReadAllBytes(Sys.strRootDir & pFileName)
             Catch ex As Exception
-                End
+                Exit Function
             End Try
 
             If (System.BitConverter.ToUInt32(bytData, 0) And DEF_BIT7) = DEF_BIT7 Then
