@@ -537,12 +537,12 @@ Partial Public Class Frm_Main
 
             If mintModel = 4 Then
 
-                ' These seeds (200 or -100) only set where the first DSM segment starts. After
-                ' that, each line uses its own levels in the loop.
-                intDSM_NEMUKE = If(JpgComm(i).intDSMNEMUKE = 1, 200, -100)
-                intDSM_POSTUR = If(JpgComm(i).intDSMPOSTUR = 1, 200, -100)
-                intDSM_EYECLOSE = If(JpgComm(i).intDSMEYECLOSE = 1, 200, -100)
-                intDSM_DWNSIDE = If(JpgComm(i).intDSMDWNSIDE = 1, 200, -100)
+                ' These seeds only set where the first DSM segment starts, using the same levels
+                ' as each line uses in the loop.
+                intDSM_NEMUKE = If(JpgComm(i).intDSMNEMUKE = 1, 200, 0)
+                intDSM_POSTUR = If(JpgComm(i).intDSMPOSTUR = 1, 150, -50)
+                intDSM_EYECLOSE = If(JpgComm(i).intDSMEYECLOSE = 1, 50, -150)
+                intDSM_DWNSIDE = If(JpgComm(i).intDSMDWNSIDE = 1, 100, -100)
 
             End If
 
