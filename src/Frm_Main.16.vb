@@ -176,8 +176,8 @@ Partial Public Class Frm_Main
             If .intShckCnt <> 0 AndAlso (pintNow = 0 Or JpgComm(pintBefore).intShckCnt = 0) Then
                 If Sys.intEventState = 7 Then ' "最初にぶつかった"チェックONなら
                     ' With event state 7, the shock marker is drawn only when the record two ahead
-                    ' carries the same shock count. pintNow + 2 must lie inside JpgComm.
-                    If CBool(JpgComm(pintNow + 2).intShckCnt = .intShckCnt) Then PrSubWrLine_Event(1, psngPt, e)
+                    ' exists and carries the same shock count.
+                    If pintNow + 2 < JpgComm.Length AndAlso CBool(JpgComm(pintNow + 2).intShckCnt = .intShckCnt) Then PrSubWrLine_Event(1, psngPt, e)
                 Else
                     PrSubWrLine_Event(1, psngPt, e)
                 End If
@@ -526,8 +526,9 @@ Partial Public Class Frm_Main
 
     Private Sub PrSubBurstFileDelete(pNo As Integer)
         Dim strPath As String
-        ' Substring(0, 14) throws if the title is shorter than 14 characters.
-        strPath = Sys.MkAvi.strSavePath & Sys.strAllTitle(Sys.MkAvi.intArrayNo).Substring(0, 14)
+        ' The file name base is the first 14 characters of the title, or the whole title
+        ' if it is shorter.
+        strPath = Sys.MkAvi.strSavePath & Sys.strAllTitle(Sys.MkAvi.intArrayNo).Substring(0, Math.Min(14, Sys.strAllTitle(Sys.MkAvi.intArrayNo).Length))
         If PuFncFileExist(strPath & "_0_" & pNo.ToString & ".avi") Then
             PuSubDlFile(strPath & "_0_" & pNo.ToString & ".avi")
         End If
