@@ -265,9 +265,9 @@ Partial Public Class Frm_Main
 
                     Directory.CreateDirectory(t__EDGE_RUNTIME_PATH)
 
-                    Dim wc As New WebClient
-                    wc.DownloadFile(_EDGE_RUNTIME_URL, ts__EDGE_RUNTIME_FILE)
-                    wc.Dispose()
+                    Using wc As New WebClient
+                        wc.DownloadFile(_EDGE_RUNTIME_URL, ts__EDGE_RUNTIME_FILE)
+                    End Using
 
                     Dim process__ As New Process
                     ' RunAs asks for elevation. If the prompt is declined, Start throws and the
