@@ -17,9 +17,9 @@ Partial Public Class Frm_Main
 
 #Region " Handles句"
     Private Sub Frm_Main_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
-        ' Characters above code 256 are swallowed so that only low codes reach the byte conversion
+        ' Characters above code 255 are swallowed so that only low codes reach the byte conversion
         ' below.
-        If e.KeyChar > ChrW(256) Then
+        If e.KeyChar > ChrW(255) Then
             e.Handled = True
             Exit Sub
         End If
@@ -835,6 +835,10 @@ Partial Public Class Frm_Main
                 ' clip index, mstrFileName + 1, is flagged complete.
                 If SBLbl_Status.ForeColor = System.Drawing.Color.Red Then 'イベント作成中の場合にイベント作成完了フラグを監視し、作成完了している時には次のファイルに飛ばす
                     If Sys.intMkCompTrack(CInt(mstrFileName) + 1) = 0 Then
+                        If Me.WindowState <> FormWindowState.Maximized Then
+                            Call PrSubSetDisplayLoading(False)
+                        End If
+                        blnGraphchange = True
                         Exit Sub
                     End If
                 End If
