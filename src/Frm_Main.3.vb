@@ -567,10 +567,11 @@ Partial Public Class Frm_Main
                     '************************
                     If (Dir(strPath, FileAttribute.Directory) <> Nothing) Then
                         Dim n As Integer
+                        Dim strBasePath As String = strPath
                         n = 0
                         Do
                             n += 1
-                            strPath = fbd.SelectedPath + "\" + strEvi + Sys.strAllTitle(Sys.MkAvi.intArrayNo).Substring(0, 14) + "(" + n.ToString + ")"
+                            strPath = strBasePath + "(" + n.ToString + ")"
                         Loop While (Dir(strPath, FileAttribute.Directory) <> Nothing)
                     End If
 
