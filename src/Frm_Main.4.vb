@@ -145,7 +145,7 @@ Partial Class Frm_Main
                     intDrawCnt = eventArgs.X / 10 * 2 - 6
                     With TBar_Position
                         If Sys.intEventState <> 0 And Sys.intEventState <> 6 Then
-                            If .Maximum >= CInt(intDrawCnt * POSITIONBIAS) Then
+                            If .Minimum <= CInt(intDrawCnt * POSITIONBIAS) And .Maximum >= CInt(intDrawCnt * POSITIONBIAS) Then
                                 .Value = intDrawCnt * POSITIONBIAS
                             End If
                         Else
@@ -176,7 +176,9 @@ Partial Class Frm_Main
                     ' to that file's duration. Example: range 1000, intSaveNo 3 gives a segment of
                     ' 250. File 2 with duration 100 at 40 s gives 500 + 100 = 600.
                     pYn = CDbl(pintDrawCnt * (pXn / DbDurat(CInt(mstrFileName))))
-                    If CInt(pXn * CInt(mstrFileName) + pYn) <= .Maximum Then
+                    If CInt(pXn * CInt(mstrFileName) + pYn) < .Minimum Then
+                        pintDrawCnt_SG = .Minimum
+                    ElseIf CInt(pXn * CInt(mstrFileName) + pYn) <= .Maximum Then
                         pintDrawCnt_SG = CInt(pXn * CInt(mstrFileName) + pYn)
                     Else
                         pintDrawCnt_SG = .Maximum
