@@ -54,12 +54,12 @@ Partial Public Class Frm_Main
                 ' In folder mode a path is looked up only up to intSaveNo. Past that,
                 ' strFileNameBak stays Nothing, File.Exists returns False, and nothing changes.
                 If CInt(mstrNextFileName) <= Sys.MkAvi.intSaveNo Then
-                    ' If the index is outside StructAviPlayInfo, the entry one below it is used
-                    ' instead.
+                    ' If the index is outside StructAviPlayInfo, strFileNameBak stays Nothing and
+                    ' nothing changes.
                     Try
                         strFileNameBak = StructAviPlayInfo(Sys.MkAvi.intArrayNo, mstrNextFileName).strFullPath_1st
                     Catch ex As Exception
-                        strFileNameBak = StructAviPlayInfo(Sys.MkAvi.intArrayNo, CInt(mstrNextFileName) - 1).strFullPath_1st
+                        strFileNameBak = Nothing
                     End Try
                 End If
 
@@ -154,11 +154,12 @@ Partial Public Class Frm_Main
                     mstrNextFileName = CInt(mstrFileName) - 1
                 End If
             End If
-            ' While intMkComp is 0, the step onto index intSaveNo is refused. This exit returns
-            ' before Timer_View is turned back on, so the timer stays off.
+            ' While intMkComp is 0, the step onto index intSaveNo is refused. Timer_View is
+            ' turned back on before this exit.
             If Sys.intMkComp(Sys.MkAvi.intArrayNo) = 0 Then
                 If Sys.MkAvi.intSaveNo = CInt(mstrNextFileName) Then
 
+                    Timer_View.Enabled = True
                     Exit Sub
 
                 End If
