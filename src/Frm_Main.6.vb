@@ -54,7 +54,7 @@ Partial Public Class Frm_Main
             If Not bteChk(511) = 18 Or Not bteChk(510) = 52 Or Not bteChk(509) = 86 Or Not bteChk(508) = 120 Then
 
                 If Not bteChk(511) = 86 Or Not bteChk(510) = 120 Or Not bteChk(509) = 144 Or Not bteChk(508) = 18 Then
-                    blnAll = False
+                    If intCount = 0 Then blnAll = False
                     Continue For
                 End If
                 mintModel = 4
@@ -274,14 +274,16 @@ Partial Public Class Frm_Main
         ' ファイル内データ出力 
         Dim Chk(pintSize - 1) As Byte
 
-        ' シーク位置変更
-        fs.Seek(-512 + pintReadNo, SeekOrigin.End)
+        Try
+            ' シーク位置変更
+            fs.Seek(-512 + pintReadNo, SeekOrigin.End)
 
-        ' ファイルデータを読み込み
-        fs.Read(Chk, 0, pintSize)
-
-        ' ファイルを閉じる
-        fs.Close()
+            ' ファイルデータを読み込み
+            fs.Read(Chk, 0, pintSize)
+        Finally
+            ' ファイルを閉じる
+            fs.Close()
+        End Try
 
         ' 戻り値設定
         PrfncGetAviFileInfo = Chk
@@ -305,8 +307,11 @@ Partial Public Class Frm_Main
 
         Dim aryByte(intFileSize - 1) As Byte
 
-        fs.Read(aryByte, 0, intFileSize)
-        fs.Close()
+        Try
+            fs.Read(aryByte, 0, intFileSize)
+        Finally
+            fs.Close()
+        End Try
         'チャプタ数を１本目の録画時間で取得
         Dim intFrames As UInt32    'フレーム数
         intFrames = BitConverter.ToUInt32(aryByte, &H20) '32
@@ -314,10 +319,9 @@ Partial Public Class Frm_Main
         intFrameRate = BitConverter.ToUInt32(aryByte, &H30) '48
         ' If the file starts with a standard AVI main header, offset 0x20 holds microseconds per
         ' frame and 0x30 holds total frames, so the product is the length in microseconds, e.g.
-        ' 33,333 × 300 = 9,999,900 (about 10 s). The multiplication is done in UInt32 before
-        ' widening to Long, so a product above 4,294,967,295 raises OverflowException under VB's
-        ' default checked arithmetic.
-        PrfncGetAviFileTime = intFrames * intFrameRate
+        ' 33,333 × 300 = 9,999,900 (about 10 s). The multiplication is done in Long, so a
+        ' product above 4,294,967,295 is kept as is.
+        PrfncGetAviFileTime = CLng(intFrames) * intFrameRate
         aryByte = Nothing
         aryByte = Nothing
     End Function
@@ -333,25 +337,26 @@ Partial Public Class Frm_Main
 
         Dim Chk(511) As Byte
 
-        fs.Seek(-512, SeekOrigin.End)
-        fs.Read(Chk, 0, 512)
-        Dim intStartAddr As Int32
-        intStartAddr = BitConverter.ToInt32(Chk, &H60)
-        Dim intReadSize As Int32
-        intReadSize = BitConverter.ToInt32(Chk, &H64)
-        ' The stored start address and size must lie inside the file, including the 8 bytes
-        ' skipped at 326. Otherwise no thumbnail is written. CLng keeps the sum from overflowing
-        ' Int32.
-        If intReadSize < 0 OrElse intStartAddr < 0 OrElse CLng(intStartAddr) + 8 + intReadSize > fs.Length Then
+        Try
+            fs.Seek(-512, SeekOrigin.End)
+            fs.Read(Chk, 0, 512)
+            Dim intStartAddr As Int32
+            intStartAddr = BitConverter.ToInt32(Chk, &H60)
+            Dim intReadSize As Int32
+            intReadSize = BitConverter.ToInt32(Chk, &H64)
+            ' The stored start address and size must lie inside the file, including the 8 bytes
+            ' skipped at the seek below. Otherwise no thumbnail is written. CLng keeps the sum from
+            ' overflowing Int32.
+            If intReadSize < 0 OrElse intStartAddr < 0 OrElse CLng(intStartAddr) + 8 + intReadSize > fs.Length Then
+                Exit Sub
+            End If
+            ReDim Chk(intReadSize - 1)
+
+            fs.Seek(intStartAddr + 8, SeekOrigin.Begin)
+            fs.Read(Chk, 0, intReadSize)
+        Finally
             fs.Close()
-            Exit Sub
-        End If
-        ReDim Chk(intReadSize - 1)
-
-        fs.Seek(intStartAddr + 8, SeekOrigin.Begin)
-        fs.Read(Chk, 0, intReadSize)
-
-        fs.Close()
+        End Try
 
         File.WriteAllBytes(pstrOutPath, Chk)
 
@@ -398,10 +403,12 @@ Partial Public Class Frm_Main
         Dim fs As New FileStream(pstrPath, FileMode.Open, FileAccess.Read)
 
         Dim bteChk(511) As Byte
-        fs.Seek(-512, SeekOrigin.End)
-        fs.Read(bteChk, 0, 512)
-
-        fs.Close()
+        Try
+            fs.Seek(-512, SeekOrigin.End)
+            fs.Read(bteChk, 0, 512)
+        Finally
+            fs.Close()
+        End Try
         ' These are the same trailer offsets as PrSubGetSubData_Trg_Local. pintIndex must be below
         ' intCountChapter, which sized these arrays.
         Sys.dblEventGMax(pintIndex) = BitConverter.ToDouble(bteChk, &H38) ' 56
