@@ -123,8 +123,12 @@ Partial Public Class Frm_Main
                 End If
             End If
         Next j
-        SBLbl_Status.Text = "サムネイル出力中"
+        Me.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf PrSubSetStatus_Thumbnail))
 
+    End Sub
+
+    Private Sub PrSubSetStatus_Thumbnail()
+        SBLbl_Status.Text = "サムネイル出力中"
     End Sub
 
     ''' <summary>
@@ -212,7 +216,7 @@ Partial Public Class Frm_Main
 
             End If
         Next j
-        SBLbl_Status.Text = "サムネイル出力中"
+        Me.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf PrSubSetStatus_Thumbnail))
 
     End Sub
 
@@ -385,7 +389,7 @@ Partial Public Class Frm_Main
         ' subfolders.
         If Dir(strAVIFolder & "*.avi") <> Nothing Then
             'サムネイル　ＡＶＩファイル　ファイル数
-            blnRet = False
+            blnRet = True
             strAVI = System.IO.Directory.GetFiles(strAVIFolder, "*.avi", IO.SearchOption.AllDirectories)
 
             Pnl_View2.Visible = False
@@ -403,7 +407,7 @@ Partial Public Class Frm_Main
 
                 'サムネイル作成
                 strCurrentName = strAVI(i).Substring(0, strAVI(i).Length - 4)
-                blnRet = PrFncMkJpg_Export(mMGrp, strCurrentName & ".jpg", 1)
+                blnRet = PrFncMkJpg_Export(mMGrp, strCurrentName & ".jpg", 1) And blnRet
 
                 ' The progress mark moves only while the wait picture is shown.
                 If PicWait.Visible = True Then
@@ -437,7 +441,7 @@ Partial Public Class Frm_Main
             'ＡＶＩファイルリストを消す
             strAVI = Nothing
 
-            ' blnRet holds only the result of the last export in the loop.
+            ' blnRet is False when any export in the loop failed.
             If blnRet = False Then
                 '再生できない場合
                 MessageBox.Show("再生するためのコーディックがありません。", "出力エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
