@@ -348,9 +348,9 @@ Partial Friend Class FrmConfig_Pr4
     Private Function PrFncReadSetupData(ByVal pID As Integer) As Byte()
         Dim pFrom As Integer            ' 開始位置
         Dim pTo As Integer              ' 終了位置
-        ' This zero array of 31233 bytes is what the caller gets on any checksum mismatch,
-        ' whatever pID asked for.
-        Dim bytInit(0 To 31232) As Byte ' [異常発生時用]初期化データ　配列インスタンスを生成
+        ' This zero array of 41984 bytes, the whole file, is what the caller gets on any checksum
+        ' mismatch, whatever pID asked for.
+        Dim bytInit(0 To 41983) As Byte ' [異常発生時用]初期化データ　配列インスタンスを生成
         Try
             Dim bytSetup() As Byte      ' 読み込みデータ
 
@@ -410,7 +410,6 @@ Partial Friend Class FrmConfig_Pr4
         Catch ex As Exception
             ' [例外]初期化データを戻り値に
             PrFncReadSetupData = bytInit
-            End
         End Try
 
     End Function
@@ -498,7 +497,7 @@ Partial Friend Class FrmConfig_Pr4
     '======================================================================================
     '   機能：セットアップ情報書込み処理（デスクトップ）
     ' 　引数：pbytData　：書込みデータ（全領域分）
-    '  戻り値：True　⇒　正常終了、False　⇒　チェックサムエラー
+    '  戻り値：True　⇒　正常終了、False　⇒　チェックサム/書込みエラー
     '======================================================================================
     Private Function PrFncWriteSetupData_DeskTop(ByVal pbytData() As Byte) As Boolean
         Dim bytAttrib() As Byte                                     ' 書込みデータ
@@ -530,7 +529,8 @@ Partial Friend Class FrmConfig_Pr4
                         strPath2 = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "\setup_b.dat"
 
                         ' Existence is checked so that new files can be created on the desktop.
-                        ' There is no Try here, so IO errors reach the caller.
+                        ' An IO error leaves the result False.
+                        Try
                         If File.Exists(strPath1) Then
                             Dim attr1 As FileAttributes = IO.File.GetAttributes(strPath1)
                             attr1 = attr1 And Not FileAttributes.ReadOnly
@@ -552,6 +552,8 @@ Partial Friend Class FrmConfig_Pr4
                         IO.File.SetAttributes(strPath1, attr3)
                         IO.File.SetAttributes(strPath2, attr4)
                         blnRslt = True  ' 正常終了
+                        Catch exc As Exception
+                        End Try
                     End If
                 End If
             End If
