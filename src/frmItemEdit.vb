@@ -88,10 +88,15 @@ Public Class frmItemEdit
 
             ' The sheet column is the kind plus 4: offices go to column 4, drivers to 5, vehicles
             ' to 6.
-            PrSubXlsSetCellData(frmMakeLog.gintEditKindNo + 4, OrgData, NewData)
+            Try
+                PrSubXlsSetCellData(frmMakeLog.gintEditKindNo + 4, OrgData, NewData)
 
-            '運転日報のExcelファイルの保存と表計算アプリの終了
-            PrSubXlsClose(strAppDataPath & "\" & DEF_FILE_NAME_BASE, True)
+                '運転日報のExcelファイルの保存と表計算アプリの終了
+                PrSubXlsClose(strAppDataPath & "\" & DEF_FILE_NAME_BASE, True)
+            Catch
+                If xlApp IsNot Nothing Then PrSubXlsClose(strAppDataPath & "\" & DEF_FILE_NAME_BASE, False)
+                Throw
+            End Try
         Else
             '変更なし
         End If
@@ -109,6 +114,7 @@ Public Class frmItemEdit
     '項目の削除ボタン処理
     Private Sub btnRemove_Click(sender As Object, e As EventArgs) Handles btnRemove.Click
         Dim Fila As DataGridViewRow
+        If DataGridView1.CurrentCell Is Nothing Then Exit Sub
         Dim index = DataGridView1.CurrentCell.RowIndex
 
         ' Selecting the current row lets a single clicked cell remove its whole row; the
@@ -277,7 +283,8 @@ Public Class frmItemEdit
         ' True means no difference; the caller writes to the sheet only on False.
         PrFncChkItemData = True
         For ii = 0 To pstrOrg.Length - 1
-            If pstrOrg(ii) <> pstrNew(ii) Then
+            Dim strNew As String = If(ii < pstrNew.Length, pstrNew(ii), Nothing)
+            If pstrOrg(ii) <> strNew Then
                 PrFncChkItemData = False
                 Exit For
             End If
