@@ -142,7 +142,9 @@ Public Class frmMainSetting
     'プロセスを起動
     Private Sub PrSubProcessStart(ByVal pPath As String)
         ' Blocks the UI thread until the started process exits.
-        Process.Start(pPath).WaitForExit()
+        Using p As Process = Process.Start(pPath)
+            p.WaitForExit()
+        End Using
     End Sub
     'ファイルの存在確認
     Function PuFncFileExist(ByVal pPath As String) As Boolean
@@ -179,6 +181,7 @@ Public Class frmMainSetting
                 blnRet = True
             End If
         Next
+        regkey.Close()
 
         PrfncSearchSoftware = blnRet
     End Function
