@@ -252,6 +252,7 @@ Public Class frmMakeLog
             ' Second pass: the 設定 sheet and the sheet for the other model are deleted, leaving the
             ' report sheet at index 1, which all later writes use. The template on disk is not
             ' saved in this pass.
+            Try
             Call PrSubXlsOpen_Report(strAppDataPath + "\" + DEF_FILE_NAME_BASE, "設定")
             Call PrSubXlsSet_Report()
             ' mintModel 4 writes to the R/AB/AL/AV columns; other values write to S/AE/AQ.
@@ -299,6 +300,10 @@ Public Class frmMakeLog
                 Loop Until Dir(strScanFilepath) = vbNullString
             End If
             Call PrSubXlsClose(strScanFilepath)
+            Catch
+                If xlApp IsNot Nothing Then Call PrSubXlsClose(strScanFilepath, False)
+                Throw
+            End Try
             MessageBox.Show("ファイル作成終了しました。", "作成終了", MessageBoxButtons.OK, MessageBoxIcon.None)
         End If
         fbd.Dispose()
@@ -637,6 +642,7 @@ Public Class frmMakeLog
             Try
                 xlBook.SaveAs(Filename:=FilePath)
             Catch ex As Exception
+                Call PrSubXlsClose(FilePath, False)
                 Throw
             End Try
         End If
