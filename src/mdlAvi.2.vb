@@ -642,7 +642,7 @@ Next_CpArea:
                     If mintModel = 4 Then
                         .intEvent = BitConverter.ToInt32(pbytData, 128 + nowAdd)
                     Else
-                        .intEvent = BitConverter.ToInt32(pbytData, 128 + nowAdd)
+                        .intEvent = BitConverter.ToInt32(pbytData, 116 + nowAdd)
                     End If
                     .intEnd = BitConverter.ToInt32(pbytData, 156 + nowAdd)
                 End With
@@ -652,7 +652,7 @@ Next_CpArea:
                     If mintModel = 4 Then
                         .intEvent = BitConverter.ToInt32(pbytData, 132 + nowAdd)
                     Else
-                        .intEvent = BitConverter.ToInt32(pbytData, 132 + nowAdd)
+                        .intEvent = BitConverter.ToInt32(pbytData, 120 + nowAdd)
                     End If
                     .intEnd = BitConverter.ToInt32(pbytData, 160 + nowAdd)
                 End With
@@ -662,7 +662,7 @@ Next_CpArea:
                     If mintModel = 4 Then
                         .intEvent = BitConverter.ToInt32(pbytData, 136 + nowAdd)
                     Else
-                        .intEvent = BitConverter.ToInt32(pbytData, 136 + nowAdd)
+                        .intEvent = BitConverter.ToInt32(pbytData, 124 + nowAdd)
                     End If
                     .intEnd = BitConverter.ToInt32(pbytData, 164 + nowAdd)
                 End With
