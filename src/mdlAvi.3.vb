@@ -41,7 +41,7 @@ Partial Module mdlAvi
 
             bytAvi = My.Resources.AviHeader_m     'コンバート用にヘッダを追記する
         Catch ex As Exception
-            End
+            Throw
         End Try
 
         'フレームの情報取得
@@ -98,7 +98,7 @@ Partial Module mdlAvi
         End Select
 
         ' When structIdxAdr is Nothing, no index entry is written and strTimeRes stays Nothing.
-        ' The file is then written as ".avi" in the folder and Nothing is returned.
+        ' No file is then written and Nothing is returned.
         If pState <> 0 Then
             If Not Sys.structIdxAdr Is Nothing Then
                 intAviSize = System.BitConverter.ToInt32(bytData, intFCamOffset + 24)
@@ -158,7 +158,9 @@ Partial Module mdlAvi
         End If
 
         'AVIヘッダー＋イベントJPGパス
-        File.WriteAllBytes(strTempPath & strTimeRes & ".avi", bytData)
+        If strTimeRes IsNot Nothing Then
+            File.WriteAllBytes(strTempPath & strTimeRes & ".avi", bytData)
+        End If
         PuFncGetThumbnail = strTimeRes
 
         strTimeRes = Nothing
@@ -204,11 +206,11 @@ Partial Module mdlAvi
                 j = intFrmStart + &HC0
             End If
 
-            ' Any read failure ends the whole application through End, not just this call.
+            ' A read failure is passed on to the caller.
             Try
                 bytData = PrFncFileRead(pPath, j, &H60)
             Catch ex As Exception
-                End
+                Throw
             End Try
 
             ' bytData holds only the 0x60 bytes read at j, so these indices count from j and match
@@ -291,7 +293,7 @@ Partial Module mdlAvi
 
             bytAvi = My.Resources.AviHeader_m     'コンバート用にヘッダを追記する
         Catch ex As Exception
-            End
+            Throw
         End Try
 
         bytTemp = New Byte(10000) {}
@@ -388,8 +390,7 @@ Partial Module mdlAvi
 
         ' New Byte(10000) holds 10001 bytes. Header, JPEG and trailer need 512 + length + 24, so
         ' 600 spare bytes are kept. A 9500-byte JPEG leaves only 501 spare, so the array grows to
-        ' 10101. WriteAllBytes writes the whole array, so bytes past the trailer go to the file as
-        ' zeros.
+        ' 10101. The array is cut to 512 + length + 24 bytes before it is written.
         If (bytTemp.Length - 600) < bytJunk.Length Then
             ReDim Preserve bytTemp(bytJunk.Length + 600)
         End If
@@ -433,6 +434,7 @@ Partial Module mdlAvi
         MI2BArr(512 + bytJunk.Length - &H1FC, bytTemp, &H1F8)
         'サイズを算出
         MI2BArr(512 + bytJunk.Length + &H18 - 8, bytTemp, &H4)
+        ReDim Preserve bytTemp(512 + bytJunk.Length + 24 - 1)
         File.WriteAllBytes(strTempPath & pstrFileName & ".avi", bytTemp)
 
         PuFncThumbnail_MkAvi_Ov = pstrFileName
@@ -501,7 +503,7 @@ Partial Module mdlAvi
 
             bytAvi = My.Resources.AviHeader_m     'コンバート用にヘッダを追記する
         Catch ex As Exception
-            End
+            Throw
         End Try
 
         bytTemp = New Byte(10000) {}
@@ -621,6 +623,7 @@ Partial Module mdlAvi
         MI2BArr(512 + bytJunk.Length - &H1FC, bytTemp, &H1F8)
         'サイズを算出
         MI2BArr(512 + bytJunk.Length + &H18 - 8, bytTemp, &H4)
+        ReDim Preserve bytTemp(512 + bytJunk.Length + 24 - 1)
         File.WriteAllBytes(strTempPath & pstrFileName & ".avi", bytTemp)
 
         PuFncThumbnail_MkAvi = pstrFileName
