@@ -23,7 +23,7 @@ Partial Module mdlAvi
             bytAllFile = IO.File.ReadAllBytes(pPath)
             bytAviHeader = My.Resources.AviHeader_m
         Catch ex As Exception
-            End
+            Throw
         End Try
         ReDim bytData(10000)
 
@@ -65,7 +65,11 @@ Partial Module mdlAvi
         Buffer.BlockCopy(bytAviHeader, 0, bytData, 0, 512)
 
         '**************************************************
-        ofs = Index + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+        If mintModel = 4 Then
+            ofs = Index + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+        Else
+            ofs = Index + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+        End If
         Select Case pState
             Case 0 'alarm
                 strSaveDir = Sys.strTempDir & DEF_DIR_TMP & "Al" & "\"
@@ -143,8 +147,9 @@ Partial Module mdlAvi
         End If
         '**************************************************
         '*===========(サイズ)==========*
-        MI2BArr((512 + bytJpg.Length - 508), bytData, &H1F4)
+        MI2BArr((512 + bytJpg.Length - 508), bytData, &H1F8)
         MI2BArr((512 + bytJpg.Length + 24 - 8), bytData, 4)
+        ReDim Preserve bytData(512 + bytJpg.Length + 24 - 1)
         IO.File.WriteAllBytes(strSaveDir & strJpgName & ".avi", bytData)
         PuFncGetJpg22 = strJpgName
 
@@ -175,7 +180,7 @@ Partial Module mdlAvi
         Try
             bytAllFile = IO.File.ReadAllBytes(pPath)
         Catch ex As Exception
-            End
+            Throw
         End Try
 
         Index = BitConverter.ToInt32(bytFileManage, 16 + 24 * pFileNo)
@@ -253,7 +258,7 @@ Partial Module mdlAvi
         Try
             bytAllFile = IO.File.ReadAllBytes(pPath)
         Catch ex As Exception
-            End
+            Throw
         End Try
 
         'sd保存イメージの時
@@ -285,7 +290,7 @@ Partial Module mdlAvi
         Try
             bytAllFile = IO.File.ReadAllBytes(pPath)
         Catch ex As Exception
-            End
+            Throw
         End Try
         With Sys
             ReDim bytData(PrFncChkLen(.structJpgSiz(0, pNo).intEvent, bytAllFile.Length))
@@ -324,7 +329,7 @@ Partial Module mdlAvi
         Try
             bytData = IO.File.ReadAllBytes(pPath)
         Catch ex As Exception
-            End
+            Throw
         End Try
 
         PuFncGetAllFrame = BitConverter.ToInt32(bytData, pDataAddr + DEF_HOF_FCAMADR + &HC)
@@ -438,7 +443,7 @@ Partial Module mdlAvi
                     End If
                 End If
             Catch ex As Exception
-                End
+                Throw
             End Try
             bytTemp = Nothing
         End With
