@@ -32,6 +32,8 @@ Partial Module mdlAvi
         intIdx2_Next_Offset = 0
         intOutPut_Next_Offset = 0
         intThumbnail_Next_Offset = 0
+        ' A build stopped by the block error leaves its buffers; they are dropped here.
+        Erase bytAvi, bytIdx1, bytIdx2, bytOutPut, bytAviHead2
         Trace.WriteLine("★★★StartNo = " & Sys.MkAvi.intNextNo)
 
         With Sys
@@ -47,8 +49,8 @@ Partial Module mdlAvi
         HofHeaderSize = 0
         Dim pintCntFile As Integer
         ' Without an offset table, DEF_CNT_FILE_CONNECT blocks are read. Otherwise the count is
-        ' the index of the 65535 sentinel in this row. The inclusive loop below then reads one
-        ' block more than that index.
+        ' the index of the 65535 sentinel in this row, which PrFncSetHeader also takes as the
+        ' number of blocks to size bytAvi. The loop stops at the event's end block (intEndNo).
         If Sys.structOfsAdr Is Nothing Then
             pintFileCount = DEF_CNT_FILE_CONNECT - 1
         Else
@@ -61,10 +63,12 @@ Partial Module mdlAvi
         For pintCntFile = 0 To pintFileCount
             pBytDat = Nothing
             Try
-                ' A missing or unreadable block ends the application.
+                ' A missing or unreadable block stops the build with the block error.
                 pBytDat = System.IO.File.ReadAllBytes(pstrSrcFile)
             Catch ex As Exception
-                End
+                Sys.intErrorNo = 1
+                ErrorNum = Sys.MkAvi.intNextNo
+                Exit Sub
             End Try
 
             Dim lngFileTop As Integer
@@ -173,7 +177,7 @@ Partial Module mdlAvi
             ' bytAviHead2 must be patched before the copy at 190, because only the copied bytes
             ' reach bytAvi.
             Call MI2BArr(intAvi_Next_Offset + intIdx_Next_Offset - 508, bytAviHead2, 504)
-            Call MI2BArr(intAvi_Next_Offset + intIdx_Next_Offset + intIdx2_Next_Offset, bytAviHead2, 4)
+            Call MI2BArr(intAvi_Next_Offset + intIdx_Next_Offset + intIdx2_Next_Offset - 8, bytAviHead2, 4)
 
             Buffer.BlockCopy(bytIdx2, 0, bytAvi, intAvi_Next_Offset + intIdx_Next_Offset, intIdx2_Next_Offset)
             Dim pbytJunk() As Byte
