@@ -218,7 +218,7 @@ Partial Module mdlAvi
             'Idx1への格納
             If intIdx_Next_Offset = 0 Then '初回
                 '１カメラ目マップ設定
-                System.Buffer.BlockCopy(pArr, intTag, bytIdx1, intIdx_Next_Offset, 8)
+                System.Buffer.BlockCopy(pArr, intHodrStart1 - intIndexStart, bytIdx1, intIdx_Next_Offset, 8)
                 System.Buffer.BlockCopy(pArr, intHodrStart1, bytIdx1, intIdx_Next_Offset + 8, intHodrEnd1 - intHodrStart1)
                 '２カメラ目マップ設定(intIdx2_Next_Offset)
                 System.Buffer.BlockCopy(pArr, intTag, bytIdx2, intIdx2_Next_Offset, 8)
@@ -253,14 +253,14 @@ Partial Module mdlAvi
                     If .structOfsAdr(0, pNo).intStart <= .structOfsAdr(1, pNo).intStart Then
                         intStgt = .structOfsAdr(0, pNo).intStart - 4
                         '基となったHDRより大きいならオフセット補正
-                        MI2BArr(System.BitConverter.ToInt32(bytIdx1, intIdx_Next_Offset + 8 + 8) - intStgt, bytIdx1, intIdx_Next_Offset + 8 + 8)
+                        MI2BArr(System.BitConverter.ToInt32(bytIdx2, intIdx2_Next_Offset + 8 + 8) - intStgt, bytIdx2, intIdx2_Next_Offset + 8 + 8)
                     Else
                         intStgt = .structOfsAdr(1, pNo).intStart - 4
-                        MI2BArr(4, bytIdx1, 8 + 8)
+                        MI2BArr(4, bytIdx2, 8 + 8)
                     End If
                     'Collect Event ddhhH分割補正
                     intNo = CInt((intHodrEnd2 - intHodrStart2) / 16) - 1
-                    For intk = 0 To intNo
+                    For intk = 1 To intNo
                         '基となったHDRより大きいならオフセット補正
                         MI2BArr(System.BitConverter.ToInt32(bytIdx2, intIdx2_Next_Offset + 16 + 16 * intk) - intStgt, bytIdx2, intIdx2_Next_Offset + 16 + 16 * intk)
                     Next
@@ -580,6 +580,7 @@ Partial Module mdlAvi
             fsm = IO.FileMode.Append
         End If
         fsTemp = New IO.FileStream(pPath, fsm, IO.FileAccess.Write)
+        Try
 
         intj = pStart
         Do
@@ -603,7 +604,9 @@ Partial Module mdlAvi
             intj = intj + 16
         Loop While (intj < pEnd)
 
-        fsTemp.Close()
+        Finally
+            fsTemp.Close()
+        End Try
 
 
     End Function
