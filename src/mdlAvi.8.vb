@@ -94,6 +94,7 @@ Partial Module mdlAvi
         fs = New System.IO.FileStream(strSaveAvix, _
                                             System.IO.FileMode.Append, _
                                             System.IO.FileAccess.Write)
+        Try
         fs.Write(bytAvi, 0, 512)
 
         For i = 0 To sa
@@ -118,7 +119,9 @@ Partial Module mdlAvi
         src = Nothing
 
         fs.Write(bytIdx1, 0, bytIdx1.Length)
-        fs.Close()
+        Finally
+            fs.Close()
+        End Try
 
         bytTemp = Nothing
         bytIdx1 = Nothing
