@@ -530,10 +530,10 @@ Partial Friend Module mdlAvi
 
         ' A folder counts only if it holds jpg\Tr0001.jpg plus the .avi, .bas and .dat files named
         ' from its first 14 characters and "_0_0". Dir returns an empty string for a missing file,
-        ' so any absence leaves the result Nothing. A name shorter than 14 characters that passes
-        ' the first check makes Substring throw.
+        ' so any absence leaves the result Nothing. A name shorter than 14 characters is not
+        ' counted either.
         tmpStr = Dir(pstrDirPath & "\jpg\Tr0001.jpg")
-        If tmpStr = "Tr0001.jpg" Then
+        If tmpStr = "Tr0001.jpg" AndAlso TitleStr.Length >= 14 Then
             tmpStr = Dir(pstrDirPath & "\" & TitleStr.Substring(0, 14) & "_0_0.avi")
             If tmpStr = TitleStr.Substring(0, 14) & "_0_0.avi" Then
                 tmpStr = Dir(pstrDirPath & "\" & TitleStr.Substring(0, 14) & "_0_0.bas")
@@ -611,9 +611,9 @@ Partial Friend Module mdlAvi
 
         ReDim tmpbuf2(tmpState - tmpAdr)
 
-        ' The copy length is tmpState - tmpAdr, one less than the ReDim'd array holds, so the last
-        ' element of tmpbuf2 always stays 0.
-        Buffer.BlockCopy(tmpBuf, tmpAdr, tmpbuf2, 0, tmpState - tmpAdr)
+        ' The copy length is tmpState - tmpAdr + 1, which fills the ReDim'd array through its last
+        ' element.
+        Buffer.BlockCopy(tmpBuf, tmpAdr, tmpbuf2, 0, tmpState - tmpAdr + 1)
 
         PrFncReadSysData = tmpbuf2
 
@@ -621,7 +621,7 @@ Partial Friend Module mdlAvi
         ' 98304 bytes and ends at 106479, inside the 143360-byte buffer. This module-level copy is
         ' refreshed on every call, whatever pID was asked for.
         ReDim bytFileManage(DEF_AOF_FLSIZ * DEF_AOF_FMD_CNT_32)
-        Buffer.BlockCopy(tmpBuf, DEF_AOF_FLADR, bytFileManage, 0, DEF_AOF_FLSIZ * DEF_AOF_FMD_CNT_32 - 1)
+        Buffer.BlockCopy(tmpBuf, DEF_AOF_FLADR, bytFileManage, 0, DEF_AOF_FLSIZ * DEF_AOF_FMD_CNT_32)
 
         tmpBuf = Nothing
         tmpBuf = Nothing
@@ -699,14 +699,14 @@ Partial Friend Module mdlAvi
 
         ReDim tmpbuf2(tmpState - tmpAdr)
 
-        Buffer.BlockCopy(tmpBuf, tmpAdr, tmpbuf2, 0, tmpState - tmpAdr)
+        Buffer.BlockCopy(tmpBuf, tmpAdr, tmpbuf2, 0, tmpState - tmpAdr + 1)
 
         PrFncReadSysData_Pr4 = tmpbuf2
 
         ' Here the table starts at offset 496 and its record count comes from intRecFlMngDtCnt,
-        ' which must be set first. With a count of 0 the copy length is -1 and BlockCopy throws.
+        ' which must be set first. With a count of 0 nothing is copied.
         ReDim bytFileManage(24 * intRecFlMngDtCnt)
-        Buffer.BlockCopy(tmpBuf, 496, bytFileManage, 0, 24 * intRecFlMngDtCnt - 1)
+        Buffer.BlockCopy(tmpBuf, 496, bytFileManage, 0, 24 * intRecFlMngDtCnt)
 
         tmpBuf = Nothing
         tmpBuf = Nothing
