@@ -442,6 +442,13 @@ Exit_Sub:
             If DeviceIoControl(hVolume, FSCTL_LOCK_VOLUME, IntPtr.Zero, 0, Nothing, 0, Nothing, IntPtr.Zero) = True Then
                 ' アンマウント
                 If DeviceIoControl(hVolume, FSCTL_DISMOUNT_VOLUME, IntPtr.Zero, 0, Nothing, 0, Nothing, IntPtr.Zero) = True Then
+                    ' 取り外し禁止を解除して排出
+                    Dim pRemoval As IntPtr = Marshal.AllocHGlobal(1)
+                    Marshal.WriteByte(pRemoval, 0)
+                    If DeviceIoControl(hVolume, IOCTL_STORAGE_MEDIA_REMOVAL, pRemoval, 1, Nothing, 0, Nothing, IntPtr.Zero) = True Then
+                        DeviceIoControl(hVolume, IOCTL_STORAGE_EJECT_MEDIA, IntPtr.Zero, 0, Nothing, 0, Nothing, IntPtr.Zero)
+                    End If
+                    Marshal.FreeHGlobal(pRemoval)
                     Exit Do
                 End If
             Else
@@ -449,6 +456,7 @@ Exit_Sub:
             End If
             iTry += 1
         Loop
+        CloseHandle(hVolume)
     End Sub
 #End Region
 
