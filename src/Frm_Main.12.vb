@@ -66,6 +66,8 @@ Partial Public Class Frm_Main
 
         fnt.Dispose()
         fnt = Nothing
+        fntD.Dispose()
+        fntD = Nothing
         pen_Read.Dispose()
         pen_Read = Nothing
 
@@ -118,6 +120,8 @@ Partial Public Class Frm_Main
 
         fnt.Dispose()
         fnt = Nothing
+        fntD.Dispose()
+        fntD = Nothing
         pen_Read.Dispose()
         pen_Read = Nothing
 
@@ -171,6 +175,8 @@ Partial Public Class Frm_Main
 
         fnt.Dispose()
         fnt = Nothing
+        fntD.Dispose()
+        fntD = Nothing
         pen_Read.Dispose()
         pen_Read = Nothing
 
@@ -223,6 +229,8 @@ Partial Public Class Frm_Main
 
         fnt.Dispose()
         fnt = Nothing
+        fntD.Dispose()
+        fntD = Nothing
         pen_Read.Dispose()
         pen_Read = Nothing
 
