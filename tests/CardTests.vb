@@ -113,6 +113,31 @@ Public Class CardTests
         End Using
     End Sub
 
+    'A folder of saved clips (PrFncGetFileInfo): a last file without the recorder's marker is
+    'skipped, not the whole folder, and an 80-minute clip keeps its length (33,333 us x 144,000).
+    <Fact>
+    Public Sub FolderOfClipsSkipsAForeignFileAndKeepsLongLengths()
+        Dim dir = NewCard(3) & "saved"
+        Directory.CreateDirectory(dir)
+        Dim names = {"a_0_0.avi", "a_0_1.avi", "zz.avi"}
+        For i = 0 To 2
+            Dim b(1023) As Byte
+            BitConverter.GetBytes(33333UI).CopyTo(b, &H20)
+            BitConverter.GetBytes(144000UI).CopyTo(b, &H30)
+            BitConverter.GetBytes(CShort(2024)).CopyTo(b, 512)
+            b(514) = 5 : b(515) = 17 : b(516) = 10 : b(517) = 20
+            b(520) = i Mod 2                                       'track number
+            If i < 2 Then BitConverter.GetBytes(&H12345678UI).CopyTo(b, 1020)  'the recorder's marker
+            File.WriteAllBytes(Path.Combine(dir, names(i)), b)
+        Next
+        Using f As New Frm_Main()
+            DirectCast(Helpers.Field(f, "Timer_View"), Timer).Enabled = False
+            Assert.True(Helpers.CallPrivate(f, "PrFncGetFileInfo", New Object() {names.Select(Function(n) Path.Combine(dir, n)).ToArray()}))
+            Dim first = DirectCast(Helpers.Field(f, "StructAviFileInfo"), Array).GetValue(0, 0)
+            Assert.Equal(33333L * 144000, CLng(Helpers.Field(first, "lngTrTime")))
+        End Using
+    End Sub
+
     'A password card (setup.dat &H55) is opened by its four characters in FrmID; a wrong one is
     'refused, counted in intPWNGCnt and the boxes are emptied for the next try.
     <Fact>

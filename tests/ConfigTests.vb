@@ -190,13 +190,13 @@ Public Class ConfigTests
         Assert.Equal(2, CardCheck(root))
     End Sub
 
-    'A code set in FrmID (set mode) is the one the card check and FrmID check mode take; パスワード
-    '解除 writes the off state; both are logged.
+    'A code set in FrmID (set mode, pasted in lowercase) is the one the card check and FrmID check
+    'mode take, a symbol failing; パスワード解除 writes the off state; both are logged.
     <Fact>
     Public Sub PasswordSetInTheDialogIsTheCardsPassword()
         For Each model In {3, 4}
             Dim root = NewCard(model)
-            For Each code In {"1A2Z", ""}
+            For Each code In {"1a2z", ""}  'pasted lowercase is taken as the capital
                 Dim f = Open(model)
                 Using a As New Answerer With {.Code = code}
                     Helpers.CallPrivate(f, "BtnSetPass_Click", f, EventArgs.Empty)
@@ -211,10 +211,10 @@ Public Class ConfigTests
                 Using id As New FrmID()
                     Helpers.CallPrivate(id, "FrmID_Load", id, EventArgs.Empty)
                     Dim boxes() As TextBox = Helpers.Field(id, "TextBoxs")
-                    For Each tried In {"1A2Y", "1A2Z"}
+                    For Each tried In {"1A2Y", "1A2!", "1A2Z"}
                         For i = 0 To 3 : boxes(i).Text = tried(i) : Next
                         Helpers.CallPrivate(id, "Btn_OK_Click", id, EventArgs.Empty)
-                        Assert.Equal(tried = code, CBool(Helpers.Field(Helpers.Field(Mdl, "SetUp_PW"), "blnPwInOK")))
+                        Assert.Equal(tried = code.ToUpper(), CBool(Helpers.Field(Helpers.Field(Mdl, "SetUp_PW"), "blnPwInOK")))
                     Next
                 End Using
                 SetField("SetUp_PW", "blnPwInOK", False) 'as before the card check, for other tests
@@ -224,14 +224,16 @@ Public Class ConfigTests
         Next
     End Sub
 
-    'Model 3: check box and list go together; speed event on turns the alarm on (100km/h); a kind
-    'changed from the file asks the erase question (いいえ undoes it, はい marks byte 4); all kinds
-    'off is refused. 録画データ消去 joins the save question; the log kind is 2 + &H20.
+    'Model 3: check box and list go together; speed event on turns the alarm on (100km/h), off again
+    'when the erase question is declined; a kind changed from the file asks the erase question
+    '(いいえ undoes it, はい marks byte 4); all kinds off is refused. 録画データ消去 joins the save question; the log kind is 2 + &H20.
     <Fact>
     Public Sub ControlRulesHoldAndTheEraseAnswerIsSaved()
         Dim root = NewCard(3)
         Patch(root, 3, 26, 1, 29, 1)
         Dim f = Open(3)
+        Assert.Equal({ERASEQ}, Answer(Sub() Rb(f, 4).PerformClick(), DialogResult.No))
+        Assert.Equal({False, 0}, {Ctl(f, "CheckBox5").Checked, Ctl(f, "ComboBox8").SelectedIndex})
         Helpers.CallPrivate(Ctl(f, "CheckBox2"), "OnClick", EventArgs.Empty)
         Assert.Equal({1, True}, {Ctl(f, "ComboBox5").SelectedIndex, Ctl(f, "ComboBox5").Enabled})
         Ctl(f, "ComboBox5").SelectedIndex = 0
@@ -273,6 +275,14 @@ Public Class ConfigTests
         Assert.Equal("営業車7", Text.Encoding.Unicode.GetString(s, &H4200, 500).TrimEnd(ChrW(0)))
         Assert.Equal({0UI, &H11223344UI}, {BitConverter.ToUInt32(s, 40), BitConverter.ToUInt32(s, &H43F8)})
         Assert.Equal(&H82, s(&H1C7C))
+        For Each model In {3, 4}  'a name over 32 Shift_JIS bytes is cut at a whole character
+            root = NewCard(model)
+            f = Open(model)
+            Ctl(f, "txtSdName").Text = New String("営"c, 17)
+            Answer(AddressOf f.Close, DialogResult.Yes)
+            s = File.ReadAllBytes(root & "setup.dat")
+            Assert.Equal(New String("営"c, 16), Text.Encoding.Unicode.GetString(s, If(model = 4, &HA200, &H4200), 500).TrimEnd(ChrW(0)))
+        Next
 
         root = NewCard(3)
         Patch(root, 3, 25, 1, 33, 2, 46, 3)
@@ -302,6 +312,41 @@ Public Class ConfigTests
         File.Copy(desk & "/setup.dat", root & "setup_b.dat")
         File.Copy(desk & "/setup_b.dat", root & "setup.dat", True)
         Assert.Equal(1, SavedExactly(before, root, 4, 47, 47)(47))
+
+        For Each model In {3, 4}  'the desktop cannot be written either: the form says so
+            root = NewCard(model)
+            File.Delete(root & "setup_b.dat")
+            Directory.CreateDirectory(root & "desk/setup.dat")
+            Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", root & "desk")
+            Try
+                f = Open(model)
+                Rb(f, 14).PerformClick()
+                Assert.Equal({ASKSAVE, "書き込みができません。"}, Answer(AddressOf f.Close, DialogResult.Yes))
+            Finally
+                Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", was)
+            End Try
+        Next
+    End Sub
+
+    'A setup.dat whose log sum fails opens on zeros the size of the whole file, and closing writes
+    'nothing; model 4's frame-rate byte 1 shows the first rate.
+    <Fact>
+    Public Sub BadSumOpensOnZerosAndFrameRateOneIsTheFirstRate()
+        For Each model In {3, 4}
+            Dim root = NewCard(model), L = If(model = 4, &H7C08, &H1C08)
+            Dim s = File.ReadAllBytes(root & "setup.dat")
+            s(L) = s(L) Xor 1
+            File.WriteAllBytes(root & "setup.dat", s)
+            Dim f = Open(model)
+            Assert.Equal(If(model = 4, &HA400, &H4400), DirectCast(Ctl(f, "bytSetUp"), Byte()).Length)
+            Answer(AddressOf f.Close)
+            Assert.Equal(s, File.ReadAllBytes(root & "setup.dat"))
+        Next
+        Dim root4 = NewCard(4)
+        Patch(root4, 4, 31, 1)
+        Dim f4 = Open(4)
+        Assert.Equal(0, Ctl(f4, "ComboBox9").SelectedIndex)
+        Answer(AddressOf f4.Close)
     End Sub
 
 End Class

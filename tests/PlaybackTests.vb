@@ -158,6 +158,54 @@ Public Class PlaybackTests
         End Using
     End Sub
 
+    'KeepAspectRate fits the card's 4:3 clip (64x48) into a 1000x500 panel at its own ratio (height
+    '500 - 9, width 491 * 4 / 3, centred); a zoom back to 1x in a smaller panel fits it the same way.
+    <Fact>
+    Public Sub FittedVideoKeepsTheClipsRatio()
+        Using f = ListedCard()
+            Dim avi = BuildClip(8) & "0.avi"
+            Using g As New DirectShowUtility.FilterGraphManager(), p As New Panel()
+                p.ClientSize = New Size(1000, 500)
+                g.OpenFile(avi)
+                g.SetParentWindow(p, True)
+                Assert.Equal(New Rectangle(172, 4, 655, 491), Helpers.Field(Helpers.Field(g, "mFilterGraph"), "mWindow"))
+                p.ClientSize = New Size(40, 20)
+                g.AdjustVideoSize_Point(p, 0, 0, 5)
+                Assert.Equal(New Rectangle(12, 4, 15, 11), Helpers.Field(Helpers.Field(g, "mFilterGraph"), "mWindow"))
+            End Using
+        End Using
+    End Sub
+
+    'A block missing when the clip is built is the block error (intErrorNo 1, ErrorNum the block),
+    'and missing when the clip's times are read an exception for the caller; neither ends the program.
+    <Fact>
+    Public Sub MissingBlockIsAnErrorNotTheEnd()
+        Using f = ListedCard()
+            SetMkAvi("intArrayNo", 0)
+            Helpers.CallPrivate(Mdl, "PuSubMkAvi_ini", 0, 0)
+            File.Delete(Path.Combine(CStr(SysOf("strRootDir")).TrimEnd("\"c), "0", "1.dat"))
+            SetSys("intErrorNo", 0)
+            Helpers.CallPrivate(Mdl, "PuSubMkAvi", 0, 0)
+            Assert.Equal({1, 1}, {CInt(SysOf("intErrorNo")), CInt(Helpers.Field(Mdl, "ErrorNum"))})
+            Assert.ThrowsAny(Of Exception)(Sub() Helpers.CallPrivate(Mdl, "PuSubMkAvi_ini", 0, 0))
+        End Using
+    End Sub
+
+    'A step onto the track still being made is refused and leaves the view timer running.
+    <Fact>
+    Public Sub RefusedStepOntoTrackInMakingKeepsTheViewTimer()
+        Using f = ListedCard()
+            Dim status As ToolStripStatusLabel = Helpers.Field(f, "SBLbl_Status")
+            Dim worker As ComponentModel.BackgroundWorker = Helpers.Field(f, "BgWorker1")
+            Helpers.CallPrivate(f, "PictBoxs_Click", DirectCast(Helpers.Field(f, "PictBoxs"), PictureBox())(2), EventArgs.Empty)
+            Assert.True(Pump(Function() Not worker.IsBusy AndAlso status.Text = "再生中"), status.Text)
+            Dim comp() As Integer = SysOf("intMkComp") : comp(0) = 0
+            SetMkAvi("intSaveNo", 1)
+            Helpers.CallPrivate(f, "PrSubTrackMove", 1)
+            Assert.True(DirectCast(Helpers.Field(f, "Timer_View"), Timer).Enabled)
+        End Using
+    End Sub
+
     'PrSubKeepPlaySpeed hands the rate of the playing graph to a new pair (0.2, 2, 4, 8; others
     'leave 1), and at the end of a track PrSubActGrpNext opens the next track in the idle pair at
     'that rate and swaps the pairs; at the end of the last track the graph pauses.

@@ -148,6 +148,22 @@ Public Class ReportTests
         Assert.Equal({"鈴木", "", ""}, {Cell(sh, "E2"), Cell(sh, "E3"), Cell(sh, "E4")})
     End Sub
 
+    'Remove with no current cell (all rows cleared) does nothing; a list read with a gap (E4 empty)
+    'whose last item is removed counts as changed.
+    <Fact>
+    Public Sub ItemEditRemoveAfterClearAndShorterList()
+        Dim f = OpenReport()
+        f.gintEditKindNo = 1
+        Using edit As New PRO4View.frmItemEdit
+            edit.Show()
+            Dim grid As DataGridView = Helpers.Field(edit, "DataGridView1")
+            grid.Rows.Clear()
+            Helpers.CallPrivate(edit, "btnRemove_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(1, grid.RowCount)
+            Assert.False(CBool(Helpers.CallPrivate(edit, "PrFncChkItemData", New String() {"田中", "鈴木", "", "佐藤", ""}, New String() {"田中", "鈴木", Nothing})))
+        End Using
+    End Sub
+
     'A template whose I2 is not DEF_XLS_FILE_VER is replaced from the resource, keeping its lists.
     <Fact>
     Public Sub OldTemplateIsReplacedAndKeepsItsLists()

@@ -87,6 +87,27 @@ Public Class SaveTests
                       "衝撃検出(駐車中),2024/05/17  11:30:05,1.20 G,-0.80 G,0.90 G,1.70 G"}, read("EventParking"))
     End Sub
 
+    'The daily report's trip log (18 columns): a trip whose power-off stamp is not set keeps its
+    'placeholder in the date column and an empty time column, so the later columns stay in place.
+    <Fact>
+    Public Sub TripLogPlaceholderKeepsDateAndTimeColumns()
+        Dim card = TempDir(), outDir = TempDir()
+        CardMaker.Write(card, 3)
+        Dim sysFile = Path.Combine(card, "system.sys")
+        Dim b = File.ReadAllBytes(sysFile)
+        b(&H23000 + 80 + 68 + 12) = 0      'second trip: power-off stamp flag
+        Using f As New Frm_Main()
+            OpenCard(f, card)
+            BitConverter.GetBytes(CUInt(Helpers.CallPrivate(f, "PrFncAddSum", b, &H23000, &H23000 + 68092))).CopyTo(b, &H23000 + 68092)
+            File.WriteAllBytes(sysFile, b)
+            Assert.True(f.PuFncMkCsvTravel2(Path.Combine(outDir, "DV.csv")))
+        End Using
+        Dim rows = File.ReadAllLines(Path.Combine(outDir, "DV.csv"), SJis)
+        Assert.Equal(18, rows(0).Split(","c).Length)
+        Assert.Equal({"2024/05/17", "13:00:00", "時刻情報がありません", "", "45.6"}, rows(2).Split(","c).Take(5))
+        Assert.Equal(18, rows(2).Split(","c).Length)
+    End Sub
+
     'A block whose sum fails in system.sys is read from system_b.sys instead; a block with no
     'records writes no file.
     <Fact>
