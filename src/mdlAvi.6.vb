@@ -21,7 +21,7 @@ RETRY_POINT:
                     If pintMax <= 8 Then  '<= 8.5m
                         pAvi = New Byte(104857600 - 1) {}   '100M
                     Else
-                        pAvi = New Byte(DEF_AVI_FILE_SIZE_SW * pintMax - 1) {}  '8.5m * 連続で繋げるavi数  bug#157
+                        pAvi = New Byte(DEF_AVI_FILE_SIZE_SW * pintMax - 1) {}  '8.5m * 連続で繋げるavi数
                     End If
                 Else
                     pAvi = New Byte(1023) {}  'page add用
@@ -78,7 +78,7 @@ RETRY_POINT:
             Buffer.BlockCopy(pArr, pintNextOfs + 48, pAvi, 128, 4)     '記録時間
             Buffer.BlockCopy(pArr, pintNextOfs + 52, pAvi, 132, 4)    'フレームレート
             Buffer.BlockCopy(pArr, pintNextOfs + 56, pAvi, 268, 4)     'フレームレート
-            Buffer.BlockCopy(pArr, pintNextOfs + 24, pAvi, 504, 4)     '日付時刻 bug#89
+            Buffer.BlockCopy(pArr, pintNextOfs + 24, pAvi, 504, 4)     '日付時刻
             If mintModel = 4 Then
                 If pArr(pintAhdr + &H2C0 + 8) = 0 Then
                     pAvi(16) = &HC0   'add JUNK,128+64  '
@@ -152,7 +152,7 @@ RETRY_POINT:
             End If
 
 
-            If CType(BitConverter.ToInt32(pArr, pintNextOfs + &HC), Integer) = 0 Then   'Replace is 2017 Bug#79
+            If CType(BitConverter.ToInt32(pArr, pintNextOfs + &HC), Integer) = 0 Then   'Replace is 2017
                 Return pintRtn
             End If
             pintAhdr_Frame = BitConverter.ToInt32(pArr, pintNextOfs + &HC)  'Parameter changed to BitConverter.ToInt32 @ 2016/07/05
@@ -161,7 +161,7 @@ RETRY_POINT:
             MI2BArr(pintAhdr_Frame + pintkekka, pAvi, &H30)
             MI2BArr(pintAhdr_Frame + pintkekka, pAvi, DEF_AVH_ALLFRC2)
 
-            pintAhdr_Frame = CType(BitConverter.ToInt32(pArr, pintNextOfs + 8), Integer)  '長さ　Bug#62 modified @ 2016/05/29  Bug#124
+            pintAhdr_Frame = CType(BitConverter.ToInt32(pArr, pintNextOfs + 8), Integer)  '長さ
             pintkekka = CInt(BitConverter.ToInt32(pAvi, &H24))   'BitConverter  reverse Length of frame modified @ 2016/07/05
             If pintAhdr_Frame > pintkekka Then
                 MI2BArr(pintAhdr_Frame, pAvi, &H24)
@@ -240,12 +240,11 @@ RETRY_POINT:
         Dim pintMovOfs As Integer
         pintMovOfs = 0 + pintStart        '開始オフセット　
         pintMovOfs = pintMovOfs + DEF_HOF_FCAMADR         '前面動画　　 
-        pintIdx1Cnt = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H18), Integer) - 4   'Bug#128 ブロックトータルバイト数(4バイト取り除き) Parameter  BitConverter @ 2016/07/05
+        pintIdx1Cnt = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H18), Integer) - 4   'ブロックトータルバイト数(4バイト取り除き) Parameter  BitConverter @ 2016/07/05
         pintIdx1Ofs = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H1C), Integer)  ' Parameter  BitConverter @ 2016/07/05
         pintIdx1Sz = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H20), Integer)   ' Parameter  BitConverter @ 2016/07/05
         pintIdx1NxtOfs = pintIdx1Ofs + pintIdx1Sz                   '次IDX1オフセット
 
-        'Bug#151
         pintIdx1NxtOfs = pintIdx1Cnt + 512 + pintIdx1Sz               '次IDX1オフセット
         If Not bytIdx2 Is Nothing Then
             pintMovOfs = 0 + pintStart
@@ -268,7 +267,7 @@ RETRY_POINT:
         Dim cnt As Integer
         Dim pintChkImage As Integer
 
-        pintAddOfs = pintIdx1Cnt + 512 + 8   'Bug#124@2016/06/02
+        pintAddOfs = pintIdx1Cnt + 512 + 8
 
 RETRY_POINT:
 
@@ -325,19 +324,19 @@ END_SKIP_POINT:
             End If
         Else
             '相対を変換する 
-            Buffer.BlockCopy(pArr, 512 + pintIdx1Ofs + 8, pIdx, intIdx_Next_Offset, pintIdx1Sz - 8)  ' Bug#42 2016/04/27 Cut Header 8 byte 
+            Buffer.BlockCopy(pArr, 512 + pintIdx1Ofs + 8, pIdx, intIdx_Next_Offset, pintIdx1Sz - 8)  ' Cut Header 8 byte 
             For i = 0 To CType(pintIdx1Sz / 16, Integer) - 1
                 MI2BArr(BitConverter.ToInt32(bytIdx1, intIdx_Next_Offset + 8 + (16 * i)) + intAvi_Next_Offset - 512, bytIdx1, intIdx_Next_Offset + 8 + (16 * i))
             Next
             intIdx_Next_Offset += pintIdx1Sz - 8
-            MI2BArr(intIdx_Next_Offset - 8, bytIdx1, CType(4, Byte))            '総容量をあげておく Bug#42 2016/04/27 Cut Buff Size 
+            MI2BArr(intIdx_Next_Offset - 8, bytIdx1, CType(4, Byte))            '総容量をあげておく Cut Buff Size 
             If Not bytIdx2 Is Nothing Then
-                Buffer.BlockCopy(pArr, 512 + pintIdx2Ofs + 8, bytIdx2, intIdx2_Next_Offset, pintIdx2Sz - 8) ' Bug#42 2016/04/27 Cut Header 8 byte 
+                Buffer.BlockCopy(pArr, 512 + pintIdx2Ofs + 8, bytIdx2, intIdx2_Next_Offset, pintIdx2Sz - 8) ' Cut Header 8 byte 
                 For i = 0 To CType(pintIdx2Sz / 16, Integer) - 1
                     MI2BArr(BitConverter.ToInt32(bytIdx2, intIdx2_Next_Offset + 8 + (16 * i)) + intAvi_Next_Offset - 512, bytIdx2, intIdx2_Next_Offset + 8 + (16 * i))
                 Next
                 intIdx2_Next_Offset += pintIdx2Sz - 8
-                MI2BArr(intIdx2_Next_Offset - 8, bytIdx2, CType(4, Byte))            '総容量をあげておく Bug#42 2016/04/27 Cut Buff Size 
+                MI2BArr(intIdx2_Next_Offset - 8, bytIdx2, CType(4, Byte))            '総容量をあげておく Cut Buff Size 
             End If
         End If
         intAvi_Next_Offset += pintIdx1Cnt
@@ -359,7 +358,7 @@ END_SKIP_POINT:
 
         If bytIdx1 Is Nothing Then
             bytIdx1 = New Byte(DEF_AVI_IDX1_SIZE - 1) {}  '4M
-            If pintCamNo = 0 Then   '前面 bug#88
+            If pintCamNo = 0 Then   '前面
                 bytIdx2 = Nothing
             Else
                 bytIdx2 = New Byte(DEF_AVI_IDX1_SIZE - 1) {}
@@ -368,17 +367,16 @@ END_SKIP_POINT:
 
         Dim pintMovOfs As Integer
         pintMovOfs = 0 + pintStart     '開始オフセット　A20-29　N
-        If mintModel = 4 And Sys.intEventState = 7 Then  'Re-assembly A20 Bug#66  Bug#129
+        If mintModel = 4 And Sys.intEventState = 7 Then  'Re-assembly A20
             pintMovOfs = pintMovOfs + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
         Else
             pintMovOfs = pintMovOfs + DEF_HOF_FCAMADR         '前面動画　　 
         End If
-        pintIdx1Cnt = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H18), Integer) - 4   'Bug#128 ブロックトータルバイト数(4バイト取り除き)  Parameter  BitConverter @ 2016/07/05
+        pintIdx1Cnt = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H18), Integer) - 4   'ブロックトータルバイト数(4バイト取り除き)  Parameter  BitConverter @ 2016/07/05
         pintIdx1Ofs = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H1C), Integer)      '  Parameter  BitConverter @ 2016/07/05
         pintIdx1Sz = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H20), Integer)    ' Parameter  BitConverter @ 2016/07/05
 
         pintIdx1NxtOfs = pintIdx1Ofs + pintIdx1Sz                   '次IDX1オフセット
-        'Bug#151
         pintIdx1NxtOfs = pintIdx1Cnt + 512 + pintIdx1Sz               '次IDX1オフセット
         If Not bytIdx2 Is Nothing Then
             pintMovOfs = 0 + pintStart
@@ -402,7 +400,7 @@ END_SKIP_POINT:
         Dim cnt As Integer
         Dim pintChkImage As Integer
 
-        pintAddOfs = pintIdx1Cnt + 512 + 8   'Bug#124@2016/06/02
+        pintAddOfs = pintIdx1Cnt + 512 + 8
 
 RETRY_POINT:
 
@@ -430,7 +428,7 @@ RETRY_POINT:
                     Buffer.BlockCopy(pArr, pintTmp + (256 * (cnt + 0)), bytOutPut, pintNextOutPut, mintArea104)
                     pintNextOutPut = pintNextOutPut + mintArea104  'Memthod Modified
                 Next
-            ElseIf Sys.intEventState = 7 And (Sys.MkAvi.intRecMode And 3) = 0 Then   '7Fps No Save A14 code Bug#96 commited 2017/03/17       
+            ElseIf Sys.intEventState = 7 And (Sys.MkAvi.intRecMode And 3) = 0 Then   '7Fps No Save A14 code
                 Buffer.BlockCopy(pArr, pintTmp + 0, bytOutPut, pintNextOutPut, mintArea104)
                 pintNextOutPut = pintNextOutPut + mintArea104  'Memthod Modified
                 Buffer.BlockCopy(pArr, pintTmp + 0, bytOutPut, pintNextOutPut, mintArea104)
@@ -448,7 +446,7 @@ RETRY_POINT:
 
         'skip
         pintAddOfs = pintAddOfs + &H10  '16byte
-        If pintAddOfs >= pintIdx1NxtOfs Then   'Bug#125 changed
+        If pintAddOfs >= pintIdx1NxtOfs Then
             GoTo END_SKIP_POINT
         End If
         GoTo RETRY_POINT
@@ -466,19 +464,19 @@ END_SKIP_POINT:
             End If
         Else
             '相対を変換する 
-            Buffer.BlockCopy(pArr, 512 + pintIdx1Ofs + 8, pIdx, intIdx_Next_Offset, pintIdx1Sz - 8)  ' Bug#42 2016/04/27 Cut Header 8 byte 
+            Buffer.BlockCopy(pArr, 512 + pintIdx1Ofs + 8, pIdx, intIdx_Next_Offset, pintIdx1Sz - 8)  ' Cut Header 8 byte 
             For i = 0 To CType(pintIdx1Sz / 16, Integer) - 1
                 MI2BArr(BitConverter.ToInt32(bytIdx1, intIdx_Next_Offset + 8 + (16 * i)) + intAvi_Next_Offset - 512, bytIdx1, intIdx_Next_Offset + 8 + (16 * i))
             Next
             intIdx_Next_Offset += pintIdx1Sz - 8
-            MI2BArr(intIdx_Next_Offset - 8, bytIdx1, CType(4, Byte))            '総容量をあげておく Bug#42 2016/04/27 Cut Buff Size 
+            MI2BArr(intIdx_Next_Offset - 8, bytIdx1, CType(4, Byte))            '総容量をあげておく Cut Buff Size 
             If Not bytIdx2 Is Nothing Then
-                Buffer.BlockCopy(pArr, 512 + pintIdx2Ofs + 8, bytIdx2, intIdx2_Next_Offset, pintIdx2Sz - 8) ' Bug#42 2016/04/27 Cut Header 8 byte 
+                Buffer.BlockCopy(pArr, 512 + pintIdx2Ofs + 8, bytIdx2, intIdx2_Next_Offset, pintIdx2Sz - 8) ' Cut Header 8 byte 
                 For i = 0 To CType(pintIdx2Sz / 16, Integer) - 1
                     MI2BArr(BitConverter.ToInt32(bytIdx2, intIdx2_Next_Offset + 8 + (16 * i)) + intAvi_Next_Offset - 512, bytIdx2, intIdx2_Next_Offset + 8 + (16 * i))
                 Next
                 intIdx2_Next_Offset += pintIdx2Sz - 8
-                MI2BArr(intIdx2_Next_Offset - 8, bytIdx2, CType(4, Byte))            '総容量をあげておく Bug#42 2016/04/27 Cut Buff Size 
+                MI2BArr(intIdx2_Next_Offset - 8, bytIdx2, CType(4, Byte))            '総容量をあげておく Cut Buff Size 
             End If
         End If
         intAvi_Next_Offset += pintIdx1Cnt
