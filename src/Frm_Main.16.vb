@@ -32,56 +32,56 @@ Partial Public Class Frm_Main
                 Select Case pintEv
                     Case 0
                         If (JpgComm(pintNow).intIMTUKARE = JpgComm(arrPreCnt(pintEv)).intIMTUKARE) Then
-                        ElseIf CBool(pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40) Then
+                        ElseIf pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 1
                         If (JpgComm(pintNow).intIMEYECLOSE = JpgComm(arrPreCnt(pintEv)).intIMEYECLOSE) Then
-                        ElseIf CBool(pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40) Then
+                        ElseIf pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 2
                         If (JpgComm(pintNow).intIMSLEEP = JpgComm(arrPreCnt(pintEv)).intIMSLEEP) Then
-                        ElseIf CBool(pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40) Then
+                        ElseIf pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 3
                         If (JpgComm(pintNow).intIMOPERATE = JpgComm(arrPreCnt(pintEv)).intIMOPERATE) Then
-                        ElseIf CBool(pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40) Then
+                        ElseIf pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 4
                         If (JpgComm(pintNow).intIMOUTSIDE = JpgComm(arrPreCnt(pintEv)).intIMOUTSIDE) Then
-                        ElseIf CBool(pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40) Then
+                        ElseIf pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 5
                         If (JpgComm(pintNow).intIMDRVMONO = JpgComm(arrPreCnt(pintEv)).intIMDRVMONO) Then
-                        ElseIf CBool(pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40) Then
+                        ElseIf pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 6
                         If (JpgComm(pintNow).intIMDRVTELP = JpgComm(arrPreCnt(pintEv)).intIMDRVTELP) Then
-                        ElseIf CBool(pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40) Then
+                        ElseIf pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 7
                         If (JpgComm(pintNow).intIMNOTFACE = JpgComm(arrPreCnt(pintEv)).intIMNOTFACE) Then
-                        ElseIf CBool(pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40) Then
+                        ElseIf pintNow - arrPreCnt(pintEv) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
@@ -96,7 +96,7 @@ Partial Public Class Frm_Main
         ' original record.
         For ii = pintEv To 0 Step -1
             If arrPreCnt(ii) <> 0 Then
-                If CBool(pintNow - arrPreCnt(ii) < JpgComm.Length() / 40) Then
+                If pintNow - arrPreCnt(ii) < JpgComm.Length() / 40 Then
                     PrSubWrLine_Event_ANZEN(ii, arrPrePt(ii), e)
                     pintNow = arrPreCnt(ii)
                 End If
@@ -177,7 +177,7 @@ Partial Public Class Frm_Main
                 If Sys.intEventState = 7 Then ' "最初にぶつかった"チェックONなら
                     ' With event state 7, the shock marker is drawn only when the record two ahead
                     ' exists and carries the same shock count.
-                    If pintNow + 2 < JpgComm.Length AndAlso CBool(JpgComm(pintNow + 2).intShckCnt = .intShckCnt) Then PrSubWrLine_Event(1, psngPt, e)
+                    If pintNow + 2 < JpgComm.Length AndAlso JpgComm(pintNow + 2).intShckCnt = .intShckCnt Then PrSubWrLine_Event(1, psngPt, e)
                 Else
                     PrSubWrLine_Event(1, psngPt, e)
                 End If
@@ -277,57 +277,57 @@ Partial Public Class Frm_Main
             With JpgComm
                 Select Case pintEv
                     Case 0
-                        If CBool(JpgComm(pintNow).intIMTUKARE = JpgComm(arrPreCnt(pintEv)).intIMTUKARE) Then
-                        ElseIf CBool((pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40) Then
+                        If JpgComm(pintNow).intIMTUKARE = JpgComm(arrPreCnt(pintEv)).intIMTUKARE Then
+                        ElseIf (pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN_Icon(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 1
-                        If CBool(JpgComm(pintNow).intIMEYECLOSE = JpgComm(arrPreCnt(pintEv)).intIMEYECLOSE) Then
-                        ElseIf CBool((pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40) Then
+                        If JpgComm(pintNow).intIMEYECLOSE = JpgComm(arrPreCnt(pintEv)).intIMEYECLOSE Then
+                        ElseIf (pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN_Icon(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 2
-                        If CBool(JpgComm(pintNow).intIMSLEEP = JpgComm(arrPreCnt(pintEv)).intIMSLEEP) Then
-                        ElseIf CBool((pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40) Then
+                        If JpgComm(pintNow).intIMSLEEP = JpgComm(arrPreCnt(pintEv)).intIMSLEEP Then
+                        ElseIf (pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN_Icon(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 3
-                        If CBool(JpgComm(pintNow).intIMOPERATE = JpgComm(arrPreCnt(pintEv)).intIMOPERATE) Then
-                        ElseIf CBool((pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40) Then
+                        If JpgComm(pintNow).intIMOPERATE = JpgComm(arrPreCnt(pintEv)).intIMOPERATE Then
+                        ElseIf (pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN_Icon(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 4
-                        If CBool(JpgComm(pintNow).intIMOUTSIDE = JpgComm(arrPreCnt(pintEv)).intIMOUTSIDE) Then
-                        ElseIf CBool((pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40) Then
+                        If JpgComm(pintNow).intIMOUTSIDE = JpgComm(arrPreCnt(pintEv)).intIMOUTSIDE Then
+                        ElseIf (pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN_Icon(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 5
-                        If CBool(JpgComm(pintNow).intIMDRVMONO = JpgComm(arrPreCnt(pintEv)).intIMDRVMONO) Then
-                        ElseIf CBool((pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40) Then
+                        If JpgComm(pintNow).intIMDRVMONO = JpgComm(arrPreCnt(pintEv)).intIMDRVMONO Then
+                        ElseIf (pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN_Icon(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 6
-                        If CBool(JpgComm(pintNow).intIMDRVTELP = JpgComm(arrPreCnt(pintEv)).intIMDRVTELP) Then
-                        ElseIf CBool((pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40) Then
+                        If JpgComm(pintNow).intIMDRVTELP = JpgComm(arrPreCnt(pintEv)).intIMDRVTELP Then
+                        ElseIf (pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN_Icon(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
                         End If
                     Case 7
-                        If CBool(JpgComm(pintNow).intIMNOTFACE = JpgComm(arrPreCnt(pintEv)).intIMNOTFACE) Then
-                        ElseIf CBool((pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40) Then
+                        If JpgComm(pintNow).intIMNOTFACE = JpgComm(arrPreCnt(pintEv)).intIMNOTFACE Then
+                        ElseIf (pintNow - arrPreCnt(pintEv)) > JpgComm.Length() / 40 Then
                             PrSubWrLine_Event_ANZEN_Icon(pintEv, psngPt, e)
                             arrPreCnt(pintEv) = pintNow
                             arrPrePt(pintEv) = psngPt
@@ -337,8 +337,8 @@ Partial Public Class Frm_Main
         End If
 
         For ii = pintEv To 0 Step -1
-            If CBool(arrPreCnt(ii) <> 0) Then
-                If CBool(pintNow - arrPreCnt(ii) < JpgComm.Length() / 40) Then
+            If arrPreCnt(ii) <> 0 Then
+                If pintNow - arrPreCnt(ii) < JpgComm.Length() / 40 Then
                     PrSubWrLine_Event_ANZEN_Icon(ii, arrPrePt(ii), e)
                     pintNow = arrPreCnt(ii)
                 End If

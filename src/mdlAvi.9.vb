@@ -448,56 +448,56 @@ Partial Module mdlAvi
             ' only when its counter exceeds every earlier frame in this call. A counter that falls
             ' back is not flagged again until it passes that peak.
             If JpgComm(I).intSfEvCnt <> 0 Then
-                If CBool(evCnt.intPreSfEvCnt < JpgComm(I).intSfEvCnt) Then
+                If evCnt.intPreSfEvCnt < JpgComm(I).intSfEvCnt Then
                     arrEvSet(I) = 1
                     evCnt.intPreSfEvCnt = JpgComm(I).intSfEvCnt
                 End If
             End If
             JpgComm(I).intShckCnt = pbytData(s + &H60)
             If JpgComm(I).intShckCnt <> 0 Then
-                If CBool(evCnt.intPreShckCnt < JpgComm(I).intShckCnt) Then
+                If evCnt.intPreShckCnt < JpgComm(I).intShckCnt Then
                     arrEvSet(I) = 1
                     evCnt.intPreShckCnt = JpgComm(I).intShckCnt
                 End If
             End If
             JpgComm(I).intSwEvCnt = pbytData(s + DEF_HOF_SWTCTD)
             If JpgComm(I).intSwEvCnt <> 0 Then
-                If CBool(evCnt.intPreSwEvCnt < JpgComm(I).intSwEvCnt) Then
+                If evCnt.intPreSwEvCnt < JpgComm(I).intSwEvCnt Then
                     arrEvSet(I) = 1
                     evCnt.intPreSwEvCnt = JpgComm(I).intSwEvCnt
                 End If
             End If
             JpgComm(I).intSmEvCnt = pbytData(s + DEF_HOF_SMACTD)
             If JpgComm(I).intSmEvCnt <> 0 Then
-                If CBool(evCnt.intPreSmEvCnt < JpgComm(I).intSmEvCnt) Then
+                If evCnt.intPreSmEvCnt < JpgComm(I).intSmEvCnt Then
                     arrEvSet(I) = 1
                     evCnt.intPreSmEvCnt = JpgComm(I).intSmEvCnt
                 End If
             End If
             JpgComm(I).intSpEvCnt = pbytData(s + &H64)
             If JpgComm(I).intSpEvCnt <> 0 Then
-                If CBool(evCnt.intPreSpEvCnt < JpgComm(I).intSpEvCnt) Then
+                If evCnt.intPreSpEvCnt < JpgComm(I).intSpEvCnt Then
                     arrEvSet(I) = 1
                     evCnt.intPreSpEvCnt = JpgComm(I).intSpEvCnt
                 End If
             End If
             JpgComm(I).intTmEvCnt = pbytData(s + DEF_HOF_DTMCTD)
             If JpgComm(I).intTmEvCnt <> 0 Then
-                If CBool(evCnt.intPreTmEvCnt < JpgComm(I).intTmEvCnt) Then
+                If evCnt.intPreTmEvCnt < JpgComm(I).intTmEvCnt Then
                     arrEvSet(I) = 1
                     evCnt.intPreTmEvCnt = JpgComm(I).intTmEvCnt
                 End If
             End If
             JpgComm(I).intSuEvCnt = pbytData(s + &H66)
             If JpgComm(I).intSuEvCnt <> 0 Then
-                If CBool(evCnt.intPreSuEvCnt < JpgComm(I).intSuEvCnt) Then
+                If evCnt.intPreSuEvCnt < JpgComm(I).intSuEvCnt Then
                     arrEvSet(I) = 1
                     evCnt.intPreSuEvCnt = JpgComm(I).intSuEvCnt
                 End If
             End If
             JpgComm(I).intSdEvCnt = pbytData(s + &H67)
             If JpgComm(I).intSdEvCnt <> 0 Then
-                If CBool(evCnt.intPreSdEvCnt < JpgComm(I).intSdEvCnt) Then
+                If evCnt.intPreSdEvCnt < JpgComm(I).intSdEvCnt Then
                     arrEvSet(I) = 1
                     evCnt.intPreSdEvCnt = JpgComm(I).intSdEvCnt
                 End If
@@ -507,7 +507,7 @@ Partial Module mdlAvi
             If mintModel = 4 Then
                 JpgComm(I).intExEvCnt = pbytData(s + &H68)
                 If JpgComm(I).intExEvCnt <> 0 Then
-                    If CBool(evCnt.intPreExEvCnt < JpgComm(I).intExEvCnt) Then
+                    If evCnt.intPreExEvCnt < JpgComm(I).intExEvCnt Then
                         arrEvSet(I) = 1
                         evCnt.intPreExEvCnt = JpgComm(I).intExEvCnt
                     End If
@@ -529,28 +529,28 @@ Partial Module mdlAvi
                     ' A value of &HFF flags the frame even without an increase, so once a counter
                     ' sits at &HFF every such frame is flagged. The two firmware-update counters
                     ' below lack this rule.
-                    If CBool(evCnt.intPreIMTUKARE < JpgComm(I).intIMTUKARE) Or (JpgComm(I).intIMTUKARE >= &HFF) Then
+                    If evCnt.intPreIMTUKARE < JpgComm(I).intIMTUKARE Or (JpgComm(I).intIMTUKARE >= &HFF) Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMTUKARE = JpgComm(I).intIMTUKARE
                     End If
                 End If
                 JpgComm(I).intIMNEMUKE = pbytData(s + DEF_HOF_IMNEMUKE)
                 If JpgComm(I).intIMNEMUKE Then
-                    If CBool(evCnt.intPreIMNEMUKE < JpgComm(I).intIMNEMUKE) Or (JpgComm(I).intIMNEMUKE >= &HFF) Then
+                    If evCnt.intPreIMNEMUKE < JpgComm(I).intIMNEMUKE Or (JpgComm(I).intIMNEMUKE >= &HFF) Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMNEMUKE = JpgComm(I).intIMNEMUKE
                     End If
                 End If
                 JpgComm(I).intIMEYECLOSE = pbytData(s + DEF_HOF_IMEYECLOSE)
                 If JpgComm(I).intIMEYECLOSE Then
-                    If CBool(evCnt.intPreIMEYECLOSE < JpgComm(I).intIMEYECLOSE) Or (JpgComm(I).intIMEYECLOSE >= &HFF) Then
+                    If evCnt.intPreIMEYECLOSE < JpgComm(I).intIMEYECLOSE Or (JpgComm(I).intIMEYECLOSE >= &HFF) Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMEYECLOSE = JpgComm(I).intIMEYECLOSE
                     End If
                 End If
                 JpgComm(I).intIMSLEEP = pbytData(s + DEF_HOF_IMSLEEP)
                 If JpgComm(I).intIMSLEEP Then
-                    If CBool(evCnt.intPreIMSLEEP < JpgComm(I).intIMSLEEP) Or (JpgComm(I).intIMSLEEP >= &HFF) Then
+                    If evCnt.intPreIMSLEEP < JpgComm(I).intIMSLEEP Or (JpgComm(I).intIMSLEEP >= &HFF) Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMSLEEP = JpgComm(I).intIMSLEEP
 
@@ -558,49 +558,49 @@ Partial Module mdlAvi
                 End If
                 JpgComm(I).intIMOPERATE = pbytData(s + DEF_HOF_IMOPERATE)
                 If JpgComm(I).intIMOPERATE Then
-                    If CBool(evCnt.intPreIMOPERATE < JpgComm(I).intIMOPERATE) Or (JpgComm(I).intIMOPERATE >= &HFF) Then
+                    If evCnt.intPreIMOPERATE < JpgComm(I).intIMOPERATE Or (JpgComm(I).intIMOPERATE >= &HFF) Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMOPERATE = JpgComm(I).intIMOPERATE
                     End If
                 End If
                 JpgComm(I).intIMOUTSIDE = pbytData(s + DEF_HOF_IMOUTSIDE)
                 If JpgComm(I).intIMOUTSIDE Then
-                    If CBool(evCnt.intPreIMOUTSIDE < JpgComm(I).intIMOUTSIDE) Or (JpgComm(I).intIMOUTSIDE >= &HFF) Then
+                    If evCnt.intPreIMOUTSIDE < JpgComm(I).intIMOUTSIDE Or (JpgComm(I).intIMOUTSIDE >= &HFF) Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMOUTSIDE = JpgComm(I).intIMOUTSIDE
                     End If
                 End If
                 JpgComm(I).intIMDRVMONO = pbytData(s + DEF_HOF_IMDRVMONO)
                 If JpgComm(I).intIMDRVMONO Then
-                    If CBool(evCnt.intPreIMDRVMONO < JpgComm(I).intIMDRVMONO) Or (JpgComm(I).intIMDRVMONO >= &HFF) Then
+                    If evCnt.intPreIMDRVMONO < JpgComm(I).intIMDRVMONO Or (JpgComm(I).intIMDRVMONO >= &HFF) Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMDRVMONO = JpgComm(I).intIMDRVMONO
                     End If
                 End If
                 JpgComm(I).intIMDRVTELP = pbytData(s + &H70)
                 If JpgComm(I).intIMDRVTELP Then
-                    If CBool(evCnt.intPreIMDRVTELP < JpgComm(I).intIMDRVTELP) Or (JpgComm(I).intIMDRVTELP >= &HFF) Then
+                    If evCnt.intPreIMDRVTELP < JpgComm(I).intIMDRVTELP Or (JpgComm(I).intIMDRVTELP >= &HFF) Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMDRVTELP = JpgComm(I).intIMDRVTELP
                     End If
                 End If
                 JpgComm(I).intIMNOTFACE = pbytData(s + DEF_HOF_IMNOTFACE)
                 If JpgComm(I).intIMNOTFACE Then
-                    If CBool(evCnt.intPreIMNOTFACE < JpgComm(I).intIMNOTFACE) Or (JpgComm(I).intIMNOTFACE >= &HFF) Then
+                    If evCnt.intPreIMNOTFACE < JpgComm(I).intIMNOTFACE Or (JpgComm(I).intIMNOTFACE >= &HFF) Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMNOTFACE = JpgComm(I).intIMNOTFACE
                     End If
                 End If
                 JpgComm(I).intIMFMUPSTAT = pbytData(s + DEF_HOF_IMFMUPSTAT)
                 If JpgComm(I).intIMFMUPSTAT Then
-                    If CBool(evCnt.intPreIMFMUPSTAT < JpgComm(I).intIMFMUPSTAT) Then
+                    If evCnt.intPreIMFMUPSTAT < JpgComm(I).intIMFMUPSTAT Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMFMUPSTAT = JpgComm(I).intIMFMUPSTAT
                     End If
                 End If
                 JpgComm(I).intIMFMUPCOMP = pbytData(s + DEF_HOF_IMFMUPCOMP)
                 If JpgComm(I).intIMFMUPCOMP Then
-                    If CBool(evCnt.intPreIMFMUPCOMP < JpgComm(I).intIMFMUPCOMP) Then
+                    If evCnt.intPreIMFMUPCOMP < JpgComm(I).intIMFMUPCOMP Then
                         arrEvSet(I) = 1
                         evCnt.intPreIMFMUPCOMP = JpgComm(I).intIMFMUPCOMP
                     End If
