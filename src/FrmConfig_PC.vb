@@ -318,7 +318,7 @@ Friend Class FrmConfig_PC
 
                 strOutPath = "Al"
 
-                strDstPath = CStr(folderBrowser.SelectedPath) & "\"
+                strDstPath = folderBrowser.SelectedPath & "\"
                 ' The SD name is added only when the chosen path does not already contain it, so
                 ' the card folder is not nested twice.
                 If Trim(Frm_Main.LblSDCard.Text) <> vbNullString AndAlso strDstPath.IndexOf(Frm_Main.LblSDCard.Text) < 0 Then

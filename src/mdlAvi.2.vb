@@ -90,8 +90,8 @@ Partial Module mdlAvi
                     ' On damaged data, a chapter ending at the file number held at byte 6 takes
                     ' the end held at byte 8 instead. A value of 65535 there drops the chapter.
                     If (blnDataDamage = True) Then
-                        If (intEnd = CType(BitConverter.ToUInt16(pbytData, 6), Long)) Then
-                            If (BitConverter.ToUInt16(pbytData, 8) = CInt(65535)) Then
+                        If (intEnd = BitConverter.ToUInt16(pbytData, 6)) Then
+                            If (BitConverter.ToUInt16(pbytData, 8) = 65535) Then
                                 GoTo Next_CpArea
                             Else
                                 intEnd = BitConverter.ToUInt16(pbytData, 8)
@@ -279,16 +279,16 @@ Next_CpArea:
                     ' replacement values at header +8 and +10.
                     If (blnDataDamage = True) Then
                         If pID = 6 Then
-                            If (intEnd = CType(BitConverter.ToUInt16(pbytData, intRecInfoParkStart + 8), Long)) Then
-                                If (BitConverter.ToUInt16(pbytData, intRecInfoParkStart + 10) = CInt(65535)) Then
+                            If (intEnd = BitConverter.ToUInt16(pbytData, intRecInfoParkStart + 8)) Then
+                                If (BitConverter.ToUInt16(pbytData, intRecInfoParkStart + 10) = 65535) Then
                                     GoTo Next_CpArea
                                 Else
                                     intEnd = BitConverter.ToUInt16(pbytData, intRecInfoParkStart + 10)
                                 End If
                             End If
                         Else
-                            If (intEnd = CType(BitConverter.ToUInt16(pbytData, intRecInfoAllStart + 8), Long)) Then
-                                If (BitConverter.ToUInt16(pbytData, intRecInfoAllStart + 10) = CInt(65535)) Then
+                            If (intEnd = BitConverter.ToUInt16(pbytData, intRecInfoAllStart + 8)) Then
+                                If (BitConverter.ToUInt16(pbytData, intRecInfoAllStart + 10) = 65535) Then
                                     GoTo Next_CpArea
                                 Else
                                     intEnd = BitConverter.ToUInt16(pbytData, intRecInfoAllStart + 10)

@@ -152,7 +152,7 @@ RETRY_POINT:
             End If
 
 
-            If CType(BitConverter.ToInt32(pArr, pintNextOfs + &HC), Integer) = 0 Then   'Replace is 2017
+            If BitConverter.ToInt32(pArr, pintNextOfs + &HC) = 0 Then   'Replace is 2017
                 Return pintRtn
             End If
             pintAhdr_Frame = BitConverter.ToInt32(pArr, pintNextOfs + &HC)  'Parameter changed to BitConverter.ToInt32 @ 2016/07/05
@@ -161,14 +161,14 @@ RETRY_POINT:
             MI2BArr(pintAhdr_Frame + pintkekka, pAvi, &H30)
             MI2BArr(pintAhdr_Frame + pintkekka, pAvi, DEF_AVH_ALLFRC2)
 
-            pintAhdr_Frame = CType(BitConverter.ToInt32(pArr, pintNextOfs + 8), Integer)  '長さ
-            pintkekka = CInt(BitConverter.ToInt32(pAvi, &H24))   'BitConverter  reverse Length of frame modified @ 2016/07/05
+            pintAhdr_Frame = BitConverter.ToInt32(pArr, pintNextOfs + 8)  '長さ
+            pintkekka = BitConverter.ToInt32(pAvi, &H24)   'BitConverter  reverse Length of frame modified @ 2016/07/05
             If pintAhdr_Frame > pintkekka Then
                 MI2BArr(pintAhdr_Frame, pAvi, &H24)
             End If
 
-            pintAhdr_Frame = CType(BitConverter.ToInt32(pArr, pintNextOfs + &H14), Integer)   'BitConverter  reverse Length of frame modified @ 2016/07/05
-            pintkekka = CInt(BitConverter.ToInt32(pAvi, &H3C))
+            pintAhdr_Frame = BitConverter.ToInt32(pArr, pintNextOfs + &H14)   'BitConverter  reverse Length of frame modified @ 2016/07/05
+            pintkekka = BitConverter.ToInt32(pAvi, &H3C)
             If pintAhdr_Frame > pintkekka Then
                 MI2BArr(pintAhdr_Frame, pAvi, &H3C)
                 MI2BArr(pintAhdr_Frame, pAvi, &H90)
@@ -199,7 +199,7 @@ RETRY_POINT:
                 End If
             End With
         End If
-        pintRtn = CType(BitConverter.ToInt16(pArr, pintNextOfs + &H1C), Integer)  ' is image size >3M or else less than 3M
+        pintRtn = BitConverter.ToInt16(pArr, pintNextOfs + &H1C)  ' is image size >3M or else less than 3M
         Return pintRtn
     End Function
     Private Function PrFncSetHeader_Trg_AllFrame(ByRef pAvi() As Byte, ByVal pArr() As Byte, ByVal pintCnt As Integer) As Integer    'Parameter changed to BitConverter.ToInt32 @ 2016/07/05
@@ -240,17 +240,17 @@ RETRY_POINT:
         Dim pintMovOfs As Integer
         pintMovOfs = 0 + pintStart        '開始オフセット　
         pintMovOfs = pintMovOfs + DEF_HOF_FCAMADR         '前面動画　　 
-        pintIdx1Cnt = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H18), Integer) - 4   'ブロックトータルバイト数(4バイト取り除き) Parameter  BitConverter @ 2016/07/05
-        pintIdx1Ofs = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H1C), Integer)  ' Parameter  BitConverter @ 2016/07/05
-        pintIdx1Sz = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H20), Integer)   ' Parameter  BitConverter @ 2016/07/05
+        pintIdx1Cnt = BitConverter.ToInt32(pArr, pintMovOfs + &H18) - 4   'ブロックトータルバイト数(4バイト取り除き) Parameter  BitConverter @ 2016/07/05
+        pintIdx1Ofs = BitConverter.ToInt32(pArr, pintMovOfs + &H1C)  ' Parameter  BitConverter @ 2016/07/05
+        pintIdx1Sz = BitConverter.ToInt32(pArr, pintMovOfs + &H20)   ' Parameter  BitConverter @ 2016/07/05
         pintIdx1NxtOfs = pintIdx1Ofs + pintIdx1Sz                   '次IDX1オフセット
 
         pintIdx1NxtOfs = pintIdx1Cnt + 512 + pintIdx1Sz               '次IDX1オフセット
         If Not bytIdx2 Is Nothing Then
             pintMovOfs = 0 + pintStart
             pintMovOfs = pintMovOfs + 128        '後面動画　　
-            pintIdx2Ofs = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H1C), Integer)   ' Parameter  BitConverter @ 2016/07/05
-            pintIdx2Sz = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H20), Integer)     ' Parameter  BitConverter @ 2016/07/05
+            pintIdx2Ofs = BitConverter.ToInt32(pArr, pintMovOfs + &H1C)   ' Parameter  BitConverter @ 2016/07/05
+            pintIdx2Sz = BitConverter.ToInt32(pArr, pintMovOfs + &H20)     ' Parameter  BitConverter @ 2016/07/05
             pintIdx2NxtOfs = pintIdx2Ofs + pintIdx2Sz                   '次IDX1オフセット
         End If
 
@@ -329,14 +329,14 @@ END_SKIP_POINT:
                 MI2BArr(BitConverter.ToInt32(bytIdx1, intIdx_Next_Offset + 8 + (16 * i)) + intAvi_Next_Offset - 512, bytIdx1, intIdx_Next_Offset + 8 + (16 * i))
             Next
             intIdx_Next_Offset += pintIdx1Sz - 8
-            MI2BArr(intIdx_Next_Offset - 8, bytIdx1, CType(4, Byte))            '総容量をあげておく Cut Buff Size 
+            MI2BArr(intIdx_Next_Offset - 8, bytIdx1, 4)            '総容量をあげておく Cut Buff Size 
             If Not bytIdx2 Is Nothing Then
                 Buffer.BlockCopy(pArr, 512 + pintIdx2Ofs + 8, bytIdx2, intIdx2_Next_Offset, pintIdx2Sz - 8) ' Cut Header 8 byte 
                 For i = 0 To CType(pintIdx2Sz / 16, Integer) - 1
                     MI2BArr(BitConverter.ToInt32(bytIdx2, intIdx2_Next_Offset + 8 + (16 * i)) + intAvi_Next_Offset - 512, bytIdx2, intIdx2_Next_Offset + 8 + (16 * i))
                 Next
                 intIdx2_Next_Offset += pintIdx2Sz - 8
-                MI2BArr(intIdx2_Next_Offset - 8, bytIdx2, CType(4, Byte))            '総容量をあげておく Cut Buff Size 
+                MI2BArr(intIdx2_Next_Offset - 8, bytIdx2, 4)            '総容量をあげておく Cut Buff Size 
             End If
         End If
         intAvi_Next_Offset += pintIdx1Cnt
@@ -372,17 +372,17 @@ END_SKIP_POINT:
         Else
             pintMovOfs = pintMovOfs + DEF_HOF_FCAMADR         '前面動画　　 
         End If
-        pintIdx1Cnt = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H18), Integer) - 4   'ブロックトータルバイト数(4バイト取り除き)  Parameter  BitConverter @ 2016/07/05
-        pintIdx1Ofs = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H1C), Integer)      '  Parameter  BitConverter @ 2016/07/05
-        pintIdx1Sz = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H20), Integer)    ' Parameter  BitConverter @ 2016/07/05
+        pintIdx1Cnt = BitConverter.ToInt32(pArr, pintMovOfs + &H18) - 4   'ブロックトータルバイト数(4バイト取り除き)  Parameter  BitConverter @ 2016/07/05
+        pintIdx1Ofs = BitConverter.ToInt32(pArr, pintMovOfs + &H1C)      '  Parameter  BitConverter @ 2016/07/05
+        pintIdx1Sz = BitConverter.ToInt32(pArr, pintMovOfs + &H20)    ' Parameter  BitConverter @ 2016/07/05
 
         pintIdx1NxtOfs = pintIdx1Ofs + pintIdx1Sz                   '次IDX1オフセット
         pintIdx1NxtOfs = pintIdx1Cnt + 512 + pintIdx1Sz               '次IDX1オフセット
         If Not bytIdx2 Is Nothing Then
             pintMovOfs = 0 + pintStart
             pintMovOfs = pintMovOfs + 128        '後面動画　　
-            pintIdx2Ofs = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H1C), Integer)   '  Parameter  BitConverter @ 2016/07/05
-            pintIdx2Sz = CType(BitConverter.ToInt32(pArr, pintMovOfs + &H20), Integer)      '  Parameter  BitConverter @ 2016/07/05
+            pintIdx2Ofs = BitConverter.ToInt32(pArr, pintMovOfs + &H1C)   '  Parameter  BitConverter @ 2016/07/05
+            pintIdx2Sz = BitConverter.ToInt32(pArr, pintMovOfs + &H20)      '  Parameter  BitConverter @ 2016/07/05
             pintIdx2NxtOfs = pintIdx2Ofs + pintIdx2Sz                   '次IDX1オフセット
         End If
 
@@ -469,14 +469,14 @@ END_SKIP_POINT:
                 MI2BArr(BitConverter.ToInt32(bytIdx1, intIdx_Next_Offset + 8 + (16 * i)) + intAvi_Next_Offset - 512, bytIdx1, intIdx_Next_Offset + 8 + (16 * i))
             Next
             intIdx_Next_Offset += pintIdx1Sz - 8
-            MI2BArr(intIdx_Next_Offset - 8, bytIdx1, CType(4, Byte))            '総容量をあげておく Cut Buff Size 
+            MI2BArr(intIdx_Next_Offset - 8, bytIdx1, 4)            '総容量をあげておく Cut Buff Size 
             If Not bytIdx2 Is Nothing Then
                 Buffer.BlockCopy(pArr, 512 + pintIdx2Ofs + 8, bytIdx2, intIdx2_Next_Offset, pintIdx2Sz - 8) ' Cut Header 8 byte 
                 For i = 0 To CType(pintIdx2Sz / 16, Integer) - 1
                     MI2BArr(BitConverter.ToInt32(bytIdx2, intIdx2_Next_Offset + 8 + (16 * i)) + intAvi_Next_Offset - 512, bytIdx2, intIdx2_Next_Offset + 8 + (16 * i))
                 Next
                 intIdx2_Next_Offset += pintIdx2Sz - 8
-                MI2BArr(intIdx2_Next_Offset - 8, bytIdx2, CType(4, Byte))            '総容量をあげておく Cut Buff Size 
+                MI2BArr(intIdx2_Next_Offset - 8, bytIdx2, 4)            '総容量をあげておく Cut Buff Size 
             End If
         End If
         intAvi_Next_Offset += pintIdx1Cnt
