@@ -148,7 +148,7 @@ Friend Class FrmConfig_PC
                 strPath += "\"
             End If
 
-            If MessageBox.Show("「" & strPath.ToString & " 」" & "に保存フォルダを作成し、録画データを保存しますがよろしいですか？", _
+            If MessageBox.Show("「" & strPath & " 」" & "に保存フォルダを作成し、録画データを保存しますがよろしいですか？", _
                 "SDカードデータ保存先作成", MessageBoxButtons.YesNo, MessageBoxIcon.None) <> vbNo Then
 
                 ' The root folder name depends on the product name.
