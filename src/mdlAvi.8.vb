@@ -346,8 +346,8 @@ L0:
 
             ' Speed is shown only when the flag byte at 52 is at least 1; the 16-bit value follows
             ' at 54.
-            If bytData(rp + 52) >= 1 Then
-                ACSenD = "Speed: " & String.Format(" {0, 4} km/h ", (BitConverter.ToInt16(bytData, rp + 52 + 2).ToString("###0")))
+            If bytData(rp + DEF_JCM_DSPSPD) >= 1 Then
+                ACSenD = "Speed: " & String.Format(" {0, 4} km/h ", (BitConverter.ToInt16(bytData, rp + DEF_JCM_DSPSPD + 2).ToString("###0")))
             Else
                 ACSenD = "Speed:  --- km/h"
             End If
@@ -405,10 +405,10 @@ L0:
 
             ' Coordinates are added only when the fix byte at 56 is 1. Seconds without a fix leave
             ' gaps in the track, not zero points.
-            If bytData(rp + 60 - 4) = 1 Then
+            If bytData(rp + DEF_JCM_GPSIDO - 4) = 1 Then
 
-                GpsLongtitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(bytData, rp + 60) / 100).ToString("#00.00"), BitConverter.ToInt32(bytData, rp + 60 + 4).ToString("0000"))
-                GpsLatitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(bytData, rp + 72) / 100).ToString("000.00"), BitConverter.ToInt32(bytData, rp + 72 + 4).ToString("0000"))
+                GpsLongtitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSIDO) / 100).ToString("#00.00"), BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSIDO + 4).ToString("0000"))
+                GpsLatitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSKEI) / 100).ToString("000.00"), BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSKEI + 4).ToString("0000"))
 
                 ' KML coordinates read longitude,latitude,altitude, so the value from 72 goes
                 ' first and altitude is fixed at 10.
@@ -482,10 +482,10 @@ L0:
 
             If rp > iFLen - mintArea104 Then Exit Do
 
-            If pbytData(rp + 60 - 4) = 1 Then
+            If pbytData(rp + DEF_JCM_GPSIDO - 4) = 1 Then
 
-                GpsLongtitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, rp + 60) / 100).ToString("#00.00"), BitConverter.ToInt32(pbytData, rp + 60 + 4).ToString("0000"))
-                GpsLatitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, rp + 72) / 100).ToString("000.00"), BitConverter.ToInt32(pbytData, rp + 72 + 4).ToString("0000"))
+                GpsLongtitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSIDO) / 100).ToString("#00.00"), BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSIDO + 4).ToString("0000"))
+                GpsLatitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSKEI) / 100).ToString("000.00"), BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSKEI + 4).ToString("0000"))
 
                 BTGps = BTGps & GpsLatitude & "," & GpsLongtitude & ",10" & vbCrLf
 
@@ -608,7 +608,7 @@ L0:
         Dim strData As String
 
         ' Only a fix byte of exactly 1 selects the positioned text.
-        If pbytData(pintStart + 60 - 4) = 1 Then
+        If pbytData(pintStart + DEF_JCM_GPSIDO - 4) = 1 Then
             strData = "測位中"
         Else
             strData = "未測位"
@@ -619,9 +619,9 @@ L0:
     Public Function PuFncGetSpeed(ByVal pbytData() As Byte, ByVal pintStart As Integer) As String
         Dim strData As String
 
-        If pbytData(pintStart + 52) >= 1 Then
+        If pbytData(pintStart + DEF_JCM_DSPSPD) >= 1 Then
             ' Speed is right-aligned to four characters, so 60 shows as "   60" between spaces.
-            strData = String.Format(" {0, 4} ", (BitConverter.ToInt16(pbytData, pintStart + 52 + 2).ToString("###0")))
+            strData = String.Format(" {0, 4} ", (BitConverter.ToInt16(pbytData, pintStart + DEF_JCM_DSPSPD + 2).ToString("###0")))
         Else
             strData = " --- "
         End If
@@ -713,7 +713,7 @@ L0:
         ' Flag bits in byte 33 differ by model: model 4 uses &H10 for this, other models use
         ' DEF_HOF_FCAMADR.
         If mintModel = 4 Then bytetemp = &H10
-        If (pbytData(pintStart + 32 + 1) And bytetemp) = bytetemp Then val = 1
+        If (pbytData(pintStart + DEF_JCM_EXTINP + 1) And bytetemp) = bytetemp Then val = 1
 
         PuFncGetBrk = val
 
@@ -726,7 +726,7 @@ L0:
         ' Only model 4 carries this flag; other models always give 0.
         If mintModel = 4 Then
             ' と 0x20
-            If (pbytData(pintStart + 32 + 1) And &H20) = &H20 Then val = 1
+            If (pbytData(pintStart + DEF_JCM_EXTINP + 1) And &H20) = &H20 Then val = 1
         End If
 
         PuFncGetRev = val
@@ -739,7 +739,7 @@ L0:
 
         If mintModel = 4 Then
             'で 0x80
-            If (pbytData(pintStart + 32 + 7) And &H80) = &H80 Then val = 1
+            If (pbytData(pintStart + DEF_JCM_EXTINP + 7) And &H80) = &H80 Then val = 1
         End If
 
         PuFncGetExtIn = val
@@ -782,7 +782,7 @@ L0:
         ' Left uses &H20, or &H8 on model 4. Right uses &H10 or &H4, so on model 4 &H10 is the
         ' brake bit instead.
         If mintModel = 4 Then bytetemp = &H8
-        If (pbytData(pintStart + 32 + 1) And bytetemp) = bytetemp Then val = 1
+        If (pbytData(pintStart + DEF_JCM_EXTINP + 1) And bytetemp) = bytetemp Then val = 1
 
         PuFncGetWinkL = val
 
@@ -797,7 +797,7 @@ L0:
 
         If mintModel = 4 Then bytetemp = &H4
 
-        If (pbytData(pintStart + 32 + 1) And bytetemp) = bytetemp Then val = 1
+        If (pbytData(pintStart + DEF_JCM_EXTINP + 1) And bytetemp) = bytetemp Then val = 1
 
         PuFncGetWinkR = val
 
@@ -811,7 +811,7 @@ L0:
         If mintModel = 4 Then
 
             'で[C0] = 0x01かつstart[C1=193] = 0なら
-            If pbytData(pintStart + 192) = 1 And pbytData(pintStart + DEF_HOF_OPCAMERASIZE) = 0 Then
+            If pbytData(pintStart + DEF_HOF_OPCAMERAVERSION) = 1 And pbytData(pintStart + DEF_HOF_OPCAMERASIZE) = 0 Then
                 val = 1
             Else
                 val = 0
@@ -826,7 +826,7 @@ L0:
         Dim strData As String
 
         ' Converts milliseconds to seconds. Example: 12345 gives " 12.345".
-        strData = " " & (BitConverter.ToInt32(pbytData, pintStart + 24) / 1000).ToString("###0.000")
+        strData = " " & (BitConverter.ToInt32(pbytData, pintStart + DEF_JCM_ENCTIM) / 1000).ToString("###0.000")
 
         PuFncGetEncTime = strData
 

@@ -453,7 +453,7 @@ Partial Module mdlAvi
                     evCnt.intPreSfEvCnt = JpgComm(I).intSfEvCnt
                 End If
             End If
-            JpgComm(I).intShckCnt = pbytData(s + &H60)
+            JpgComm(I).intShckCnt = pbytData(s + DEF_HOF_SHOCTD)
             If JpgComm(I).intShckCnt <> 0 Then
                 If evCnt.intPreShckCnt < JpgComm(I).intShckCnt Then
                     arrEvSet(I) = 1
@@ -474,7 +474,7 @@ Partial Module mdlAvi
                     evCnt.intPreSmEvCnt = JpgComm(I).intSmEvCnt
                 End If
             End If
-            JpgComm(I).intSpEvCnt = pbytData(s + &H64)
+            JpgComm(I).intSpEvCnt = pbytData(s + DEF_HOF_SPDCTD)
             If JpgComm(I).intSpEvCnt <> 0 Then
                 If evCnt.intPreSpEvCnt < JpgComm(I).intSpEvCnt Then
                     arrEvSet(I) = 1
@@ -488,7 +488,7 @@ Partial Module mdlAvi
                     evCnt.intPreTmEvCnt = JpgComm(I).intTmEvCnt
                 End If
             End If
-            JpgComm(I).intSuEvCnt = pbytData(s + &H66)
+            JpgComm(I).intSuEvCnt = pbytData(s + DEF_HOF_QUPCTD)
             If JpgComm(I).intSuEvCnt <> 0 Then
                 If evCnt.intPreSuEvCnt < JpgComm(I).intSuEvCnt Then
                     arrEvSet(I) = 1
@@ -505,7 +505,7 @@ Partial Module mdlAvi
             ' Model 4 only. For other models the extended counters, DSM flags, sensors and camera
             ' fields stay 0 from the ReDim, and frames can be flagged only by the base counters.
             If mintModel = 4 Then
-                JpgComm(I).intExEvCnt = pbytData(s + &H68)
+                JpgComm(I).intExEvCnt = pbytData(s + DEF_HOF_EXTCTD)
                 If JpgComm(I).intExEvCnt <> 0 Then
                     If evCnt.intPreExEvCnt < JpgComm(I).intExEvCnt Then
                         arrEvSet(I) = 1
@@ -577,7 +577,7 @@ Partial Module mdlAvi
                         evCnt.intPreIMDRVMONO = JpgComm(I).intIMDRVMONO
                     End If
                 End If
-                JpgComm(I).intIMDRVTELP = pbytData(s + &H70)
+                JpgComm(I).intIMDRVTELP = pbytData(s + DEF_HOF_IMDRVTELP)
                 If JpgComm(I).intIMDRVTELP Then
                     If evCnt.intPreIMDRVTELP < JpgComm(I).intIMDRVTELP Or (JpgComm(I).intIMDRVTELP >= &HFF) Then
                         arrEvSet(I) = 1
@@ -605,21 +605,21 @@ Partial Module mdlAvi
                         evCnt.intPreIMFMUPCOMP = JpgComm(I).intIMFMUPCOMP
                     End If
                 End If
-                JpgComm(I).intIMRESERVE1 = pbytData(s + &H74)             '20250530追加
+                JpgComm(I).intIMRESERVE1 = pbytData(s + DEF_HOF_IMRESERVE1)             '20250530追加
                 JpgComm(I).intIMRESERVE2 = pbytData(s + DEF_HOF_IMRESERVE2)             '20250530追加
-                JpgComm(I).intLMT84DCKRTEMPSENSOR = pbytData(s + &H76)   '20241023追加
+                JpgComm(I).intLMT84DCKRTEMPSENSOR = pbytData(s + DEF_HOF_LMT84DCKRTEMPSENSOR)   '20241023追加
                 JpgComm(I).intIMX7TEMPSENSOR = pbytData(s + DEF_HOF_IMX7TEMPSENSOR)   'IMHd800からIMX7温度センサー追加
-                JpgComm(I).intINPUTVOLTAGEMONITOR = pbytData(s + &H78)   '人間系入力電力モニター値追加　1バイトHEX 20241205
+                JpgComm(I).intINPUTVOLTAGEMONITOR = pbytData(s + DEF_HOF_INPUTVOLTAGEMONITOR)   '人間系入力電力モニター値追加　1バイトHEX 20241205
 
-                JpgComm(I).intOPCAMVER = pbytData(s + &HC0)
+                JpgComm(I).intOPCAMVER = pbytData(s + DEF_HOF_OPCAMERAVERSION)
                 JpgComm(I).intOPCAMSIZE = pbytData(s + DEF_HOF_OPCAMERASIZE)
             End If
 
             ' The byte at &H38 must equal 1 for GPS to be read. Example: 3541 at &H3C becomes
             ' "35.41" and 13945 at &H48 becomes "139.45" before PrFncConvGpsData.
-            If pbytData(s + &H3C - 4) = 1 Then
-                JpgComm(I).strGpsido_G = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, s + &H3C) / 100).ToString("#00.00"), BitConverter.ToInt32(pbytData, s + &H40).ToString("0000"))
-                JpgComm(I).strGpskei_G = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, s + &H48) / 100).ToString("000.00"), BitConverter.ToInt32(pbytData, s + &H4C).ToString("0000"))
+            If pbytData(s + DEF_JCM_GPSIDO - 4) = 1 Then
+                JpgComm(I).strGpsido_G = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, s + DEF_JCM_GPSIDO) / 100).ToString("#00.00"), BitConverter.ToInt32(pbytData, s + DEF_JCM_GPSIDO + 4).ToString("0000"))
+                JpgComm(I).strGpskei_G = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, s + DEF_JCM_GPSKEI) / 100).ToString("000.00"), BitConverter.ToInt32(pbytData, s + DEF_JCM_GPSKEI + 4).ToString("0000"))
             Else
                 JpgComm(I).strGpsido_G = "0.000000"
                 JpgComm(I).strGpskei_G = "0.000000"
