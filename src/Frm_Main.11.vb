@@ -441,8 +441,8 @@ Partial Public Class Frm_Main
 
         ' Captured here because the completion handler reads them after the page finishes loading.
         InitialZoom = intGmapZoom
-        InitialLatitude = mapPoints(0)
-        InitialLongitude = mapPoints(1)
+        InitialLongitude = mapPoints(0)
+        InitialLatitude = mapPoints(1)
         InitialMapType = GmapTypeID
         InitialTilt = intGmapTilt
 
@@ -473,9 +473,9 @@ Partial Public Class Frm_Main
 
             If intGmapLoad = 1 Then
                 '驚きの１行
-                Call WebBrowser1.Document.InvokeScript("Initialize", {InitialZoom, InitialLatitude, InitialLongitude, CInt(InitialMapType), InitialTilt})
-                ' Points are stored longitude-first but passed latitude-first, hence the swapped
-                ' indices here and for the markers.
+                Call WebBrowser1.Document.InvokeScript("Initialize", {InitialZoom, InitialLongitude, InitialLatitude, CInt(InitialMapType), InitialTilt})
+                ' Points are stored longitude-first, as Initialize takes them, but Map_NextPoint and
+                ' Map_AddMark take latitude first, hence the swapped indices below.
                 Call Map_NextPoint(mapPoints(1), mapPoints(0), EdgeBrowser)
                 If mapMarks IsNot Nothing Then
                     For loopCount = 0 To mapMarks.Length() - 1 Step 2
@@ -512,8 +512,8 @@ Partial Public Class Frm_Main
         AddHandler WebView21.NavigationCompleted, AddressOf WebView2_DocumentCompleted
 
         InitialZoom = intGmapZoom
-        InitialLatitude = mapPoints(0)
-        InitialLongitude = mapPoints(1)
+        InitialLongitude = mapPoints(0)
+        InitialLatitude = mapPoints(1)
         InitialMapType = GmapTypeID
         InitialTilt = intGmapTilt
 
@@ -558,7 +558,7 @@ Partial Public Class Frm_Main
             If intGmapLoad = 1 Then
                 '驚きの１行
                 Dim call_script As String = "Initialize(" & InitialZoom.ToString() & ", " &
-                    InitialLatitude.ToString() & "," & InitialLongitude.ToString() & "," & CInt(InitialMapType).ToString() &
+                    InitialLongitude.ToString() & "," & InitialLatitude.ToString() & "," & CInt(InitialMapType).ToString() &
                      "," & InitialTilt.ToString() & ")"
 
                 ' Not awaited: the calls below are queued without waiting for Initialize to

@@ -155,8 +155,8 @@ Partial Public Class Frm_Main
    Private mapPoints() As Double
    Private mapMarks() As Double
    Private InitialZoom As Integer
-   Private InitialLatitude As Double
    Private InitialLongitude As Double
+   Private InitialLatitude As Double
    Private InitialMapType As GMapType
    Private InitialTilt As Integer
    Private intGmapTime As Integer                                                   'Googlemaps用タイマ
