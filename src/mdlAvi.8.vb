@@ -310,8 +310,8 @@ L0:
         Dim ACSenX As String
         Dim ACSenY As String
         Dim ACSenZ As String
-        Dim GpsLongtitude As String
         Dim GpsLatitude As String
+        Dim GpsLongitude As String
 
         RevData = Nothing
 
@@ -407,12 +407,12 @@ L0:
             ' gaps in the track, not zero points.
             If bytData(rp + DEF_JCM_GPSIDO - 4) = 1 Then
 
-                GpsLongtitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSIDO) / 100).ToString("#00.00"), BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSIDO + 4).ToString("0000"))
-                GpsLatitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSKEI) / 100).ToString("000.00"), BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSKEI + 4).ToString("0000"))
+                GpsLatitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSIDO) / 100).ToString("#00.00"), BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSIDO + 4).ToString("0000"))
+                GpsLongitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSKEI) / 100).ToString("000.00"), BitConverter.ToInt32(bytData, rp + DEF_JCM_GPSKEI + 4).ToString("0000"))
 
                 ' KML coordinates read longitude,latitude,altitude, so the value from 72 goes
                 ' first and altitude is fixed at 10.
-                BTGps = BTGps & GpsLatitude & "," & GpsLongtitude & ",10" & vbCrLf
+                BTGps = BTGps & GpsLongitude & "," & GpsLatitude & ",10" & vbCrLf
 
             End If
 
@@ -464,12 +464,12 @@ L0:
         Dim iFLen As Integer
         Dim rp As Integer
 
-        Dim GpsLongtitude As String
         Dim GpsLatitude As String
+        Dim GpsLongitude As String
         Dim BTGps As String
 
-        GpsLongtitude = Nothing
         GpsLatitude = Nothing
+        GpsLongitude = Nothing
         BTGps = Nothing
 
         iFLen = pbytData.Length
@@ -484,10 +484,10 @@ L0:
 
             If pbytData(rp + DEF_JCM_GPSIDO - 4) = 1 Then
 
-                GpsLongtitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSIDO) / 100).ToString("#00.00"), BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSIDO + 4).ToString("0000"))
-                GpsLatitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSKEI) / 100).ToString("000.00"), BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSKEI + 4).ToString("0000"))
+                GpsLatitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSIDO) / 100).ToString("#00.00"), BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSIDO + 4).ToString("0000"))
+                GpsLongitude = PrFncConvGpsData(CSng(BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSKEI) / 100).ToString("000.00"), BitConverter.ToInt32(pbytData, rp + DEF_JCM_GPSKEI + 4).ToString("0000"))
 
-                BTGps = BTGps & GpsLatitude & "," & GpsLongtitude & ",10" & vbCrLf
+                BTGps = BTGps & GpsLongitude & "," & GpsLatitude & ",10" & vbCrLf
 
             End If
 
