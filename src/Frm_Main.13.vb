@@ -16,7 +16,7 @@ Partial Public Class Frm_Main
     ''' </summary>
     Private Sub PrSubWrTravelData(ByVal pbytDat() As Byte, ByVal pstrPath As String)
 
-        Const DEF_SPEED_POS_Y As Integer = 60
+        Const DEF_SEC_PER_MIN As Integer = 60
 
         Dim intRec As Integer
         Dim intRecCnt As Integer
@@ -115,17 +115,17 @@ Partial Public Class Frm_Main
                 ' literal "00", so 125 gives "00:02:05", while hours 1 to 9 are not padded.
                 irecoffset = BitConverter.ToInt32(pbytDat, iSDCardLogCnt + 28 + i * itempLogCnt)
                 If irecoffset >= 3600 Then
-                    strOnTimeA = (irecoffset \ 3600).ToString & ":" & ((irecoffset \ DEF_SPEED_POS_Y Mod DEF_SPEED_POS_Y)).ToString("00") & ":" & ((irecoffset Mod DEF_SPEED_POS_Y)).ToString("00")
+                    strOnTimeA = (irecoffset \ 3600).ToString & ":" & ((irecoffset \ DEF_SEC_PER_MIN Mod DEF_SEC_PER_MIN)).ToString("00") & ":" & ((irecoffset Mod DEF_SEC_PER_MIN)).ToString("00")
                 Else
-                    strOnTimeA = "00:" & ((irecoffset \ DEF_SPEED_POS_Y Mod DEF_SPEED_POS_Y)).ToString("00") & ":" & ((irecoffset Mod DEF_SPEED_POS_Y)).ToString("00")
+                    strOnTimeA = "00:" & ((irecoffset \ DEF_SEC_PER_MIN Mod DEF_SEC_PER_MIN)).ToString("00") & ":" & ((irecoffset Mod DEF_SEC_PER_MIN)).ToString("00")
                 End If
 
                 ' Same conversion as above; this value fills the speeding-time column.
                 irecoffset = BitConverter.ToInt32(pbytDat, iSDCardLogCnt + 32 + i * itempLogCnt)
                 If irecoffset >= 3600 Then
-                    strOffTimeA = (irecoffset \ 3600).ToString & ":" & ((irecoffset \ DEF_SPEED_POS_Y Mod DEF_SPEED_POS_Y)).ToString("00") & ":" & ((irecoffset Mod DEF_SPEED_POS_Y)).ToString("00")
+                    strOffTimeA = (irecoffset \ 3600).ToString & ":" & ((irecoffset \ DEF_SEC_PER_MIN Mod DEF_SEC_PER_MIN)).ToString("00") & ":" & ((irecoffset Mod DEF_SEC_PER_MIN)).ToString("00")
                 Else
-                    strOffTimeA = "00:" & ((irecoffset \ DEF_SPEED_POS_Y Mod DEF_SPEED_POS_Y)).ToString("00") & ":" & ((irecoffset Mod DEF_SPEED_POS_Y)).ToString("00")
+                    strOffTimeA = "00:" & ((irecoffset \ DEF_SEC_PER_MIN Mod DEF_SEC_PER_MIN)).ToString("00") & ":" & ((irecoffset Mod DEF_SEC_PER_MIN)).ToString("00")
                 End If
 
                 ' The Int16 counts become strings by implicit conversion. Rows put C and D (impact
@@ -288,7 +288,7 @@ Partial Public Class Frm_Main
     ''' </summary>
     Private Sub PrSubWrTravelData2(ByVal pbytDat() As Byte, ByVal pstrPath As String)
 
-        Const DEF_SPEED_POS_Y As Integer = 60
+        Const DEF_SEC_PER_MIN As Integer = 60
 
         Dim intRec As Integer
         Dim intRecCnt As Integer
@@ -375,16 +375,16 @@ Partial Public Class Frm_Main
 
                 irecoffset = BitConverter.ToInt32(pbytDat, iSDCardLogCnt + 28 + i * itempLogCnt)
                 If irecoffset >= 3600 Then
-                    strOnTimeA = (irecoffset \ 3600).ToString & ":" & ((irecoffset \ DEF_SPEED_POS_Y Mod DEF_SPEED_POS_Y)).ToString("00") & ":" & ((irecoffset Mod DEF_SPEED_POS_Y)).ToString("00")
+                    strOnTimeA = (irecoffset \ 3600).ToString & ":" & ((irecoffset \ DEF_SEC_PER_MIN Mod DEF_SEC_PER_MIN)).ToString("00") & ":" & ((irecoffset Mod DEF_SEC_PER_MIN)).ToString("00")
                 Else
-                    strOnTimeA = "00:" & ((irecoffset \ DEF_SPEED_POS_Y Mod DEF_SPEED_POS_Y)).ToString("00") & ":" & ((irecoffset Mod DEF_SPEED_POS_Y)).ToString("00")
+                    strOnTimeA = "00:" & ((irecoffset \ DEF_SEC_PER_MIN Mod DEF_SEC_PER_MIN)).ToString("00") & ":" & ((irecoffset Mod DEF_SEC_PER_MIN)).ToString("00")
                 End If
 
                 irecoffset = BitConverter.ToInt32(pbytDat, iSDCardLogCnt + 32 + i * itempLogCnt)
                 If irecoffset >= 3600 Then
-                    strOffTimeA = (irecoffset \ 3600).ToString & ":" & ((irecoffset \ DEF_SPEED_POS_Y Mod DEF_SPEED_POS_Y)).ToString("00") & ":" & ((irecoffset Mod DEF_SPEED_POS_Y)).ToString("00")
+                    strOffTimeA = (irecoffset \ 3600).ToString & ":" & ((irecoffset \ DEF_SEC_PER_MIN Mod DEF_SEC_PER_MIN)).ToString("00") & ":" & ((irecoffset Mod DEF_SEC_PER_MIN)).ToString("00")
                 Else
-                    strOffTimeA = "00:" & ((irecoffset \ DEF_SPEED_POS_Y Mod DEF_SPEED_POS_Y)).ToString("00") & ":" & ((irecoffset Mod DEF_SPEED_POS_Y)).ToString("00")
+                    strOffTimeA = "00:" & ((irecoffset \ DEF_SEC_PER_MIN Mod DEF_SEC_PER_MIN)).ToString("00") & ":" & ((irecoffset Mod DEF_SEC_PER_MIN)).ToString("00")
                 End If
 
                 strCount1 = BitConverter.ToInt16(pbytDat, iSDCardLogCnt + 36 + i * itempLogCnt)
