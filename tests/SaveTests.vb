@@ -11,7 +11,7 @@ Public Class SaveTests
         Avi.GetField(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, value)
     End Sub
 
-    'Opens a generated card as Frm_Main.5 does: root folder, then the model from setup.dat.
+    'Opens a generated card as Frm_Main.CardLoad does: root folder, then the model from setup.dat.
     Private Shared Function OpenCard(f As Frm_Main, dir As String) As Integer
         Dim sys As ValueType = Helpers.Field(Avi, "Sys")
         sys.GetType().GetField("strRootDir").SetValue(sys, dir & Path.DirectorySeparatorChar)
@@ -69,7 +69,7 @@ Public Class SaveTests
         CardMaker.Write(card, 4)
         Using f As New Frm_Main()
             Assert.Equal(4, OpenCard(f, card))
-            'The section starts Frm_Main.5 sets for the small model-4 layout.
+            'The section starts Frm_Main.CardLoad sets for the small model-4 layout.
             SetModule("intTravelLogStart", 200704) : SetModule("intTravelEvLogStart", 321024)
             SetModule("intParkingLogStart", 397312) : SetModule("intParkingEvLogStart", 487424)
             For Each kind In {"Travel", "Event", "Parking", "EventParking"}
