@@ -50,15 +50,15 @@ RETRY_POINT:
             pintAhdr = pintNextOfs
             If pintCamNo = 0 Then '速度対応 2017 
                 If Sys.intEventState = 7 Then
-                    pintNextOfs = pintNextOfs + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR '速度対応
+                    pintNextOfs = pintNextOfs + 192 '速度対応
                 Else
                     pintNextOfs = pintNextOfs + DEF_HOF_FCAMADR
                 End If
             Else
                 If Sys.intEventState = 7 Then
-                    pintNextOfs = pintNextOfs + DEF_HOF_FCAMADR * 4 '速度対応
+                    pintNextOfs = pintNextOfs + 256 '速度対応
                 Else
-                    pintNextOfs = pintNextOfs + DEF_HOF_FCAMADR * 2
+                    pintNextOfs = pintNextOfs + DEF_HOF_RCAMADR
                 End If
 
             End If
@@ -69,7 +69,7 @@ RETRY_POINT:
             Buffer.BlockCopy(pArr, pintNextOfs + &HC, pAvi, DEF_AVH_ALLFRC2, &H4)    ' Ofs to dwTotalFrames
             Buffer.BlockCopy(pArr, pintNextOfs + &H14, pAvi, &H3C, &H4)    ' Ofs to dwSuggestedBufferSize
             Buffer.BlockCopy(pArr, pintNextOfs + &H14, pAvi, &H90, &H4)    ' Ofs to dwSuggestedBufferSize
-            Buffer.BlockCopy(pArr, pintNextOfs + &H24, pAvi, DEF_HOF_FCAMADR, &H4)    ' Ofs to biWidth
+            Buffer.BlockCopy(pArr, pintNextOfs + &H24, pAvi, &H40, &H4)    ' Ofs to biWidth
             Buffer.BlockCopy(pArr, pintNextOfs + &H24, pAvi, DEF_AOF_CPADR, &H4)    ' Ofs to biWidth
             Buffer.BlockCopy(pArr, pintNextOfs + &H28, pAvi, &H44, &H4)    ' Ofs to biHeight
             Buffer.BlockCopy(pArr, pintNextOfs + &H28, pAvi, &HB4, &H4)    ' Ofs to biHeight
@@ -139,15 +139,15 @@ RETRY_POINT:
             pintAhdr = pintNextOfs
             If pintCamNo = 0 Then  '先に
                 If Sys.intEventState = 7 Then
-                    pintNextOfs = pintNextOfs + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR '速度対応
+                    pintNextOfs = pintNextOfs + 192 '速度対応
                 Else
                     pintNextOfs = pintNextOfs + DEF_HOF_FCAMADR
                 End If
             Else
                 If Sys.intEventState = 7 Then
-                    pintNextOfs = pintNextOfs + DEF_HOF_FCAMADR * 4 '速度対応
+                    pintNextOfs = pintNextOfs + 256 '速度対応
                 Else
-                    pintNextOfs = pintNextOfs + DEF_HOF_FCAMADR * 2
+                    pintNextOfs = pintNextOfs + DEF_HOF_RCAMADR
                 End If
             End If
 
@@ -368,7 +368,7 @@ END_SKIP_POINT:
         Dim pintMovOfs As Integer
         pintMovOfs = 0 + pintStart     '開始オフセット　A20-29　N
         If mintModel = 4 And Sys.intEventState = 7 Then  'Re-assembly A20
-            pintMovOfs = pintMovOfs + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+            pintMovOfs = pintMovOfs + 192
         Else
             pintMovOfs = pintMovOfs + DEF_HOF_FCAMADR         '前面動画　　 
         End If

@@ -51,14 +51,14 @@ Partial Module mdlAvi
         With Sys
 
             If mintModel = 4 And Sys.intEventState = 7 Then
-                intOfset = intOfset + pintStart + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+                intOfset = intOfset + pintStart + 192
             Else
                 intOfset = intOfset + pintStart + DEF_HOF_FCAMADR
             End If
             intHodrStart1 = System.BitConverter.ToInt32(pArr, intOfset + 24) - 4    '0ffsetを-4補正
 
             If mintModel = 4 And Sys.intEventState = 7 Then
-                intOfset = 0 + pintStart + 128 + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+                intOfset = 0 + pintStart + 256
             Else
                 intOfset = 0 + pintStart + 128
             End If
@@ -337,7 +337,7 @@ Partial Module mdlAvi
         With Sys
 
             If mintModel = 4 And Sys.intEventState = 7 Then
-                intOfset = intOfset + pintStart + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+                intOfset = intOfset + pintStart + 192
             Else
                 intOfset = intOfset + pintStart + DEF_HOF_FCAMADR
             End If

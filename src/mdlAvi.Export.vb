@@ -708,10 +708,10 @@ L0:
         val = 0
 
         Dim bytetemp As Byte
-        bytetemp = DEF_HOF_FCAMADR
+        bytetemp = &H40
 
         ' Flag bits in byte 33 differ by model: model 4 uses &H10 for this, other models use
-        ' DEF_HOF_FCAMADR.
+        ' &H40.
         If mintModel = 4 Then bytetemp = &H10
         If (pbytData(pintStart + DEF_JCM_EXTINP + 1) And bytetemp) = bytetemp Then val = 1
 

@@ -37,7 +37,7 @@ Partial Module mdlAvi
         Buffer.BlockCopy(bytAllFile, ofs + 12, bytAviHeader, DEF_AVH_ALLFRC2, 4)
         Buffer.BlockCopy(bytAllFile, ofs + 20, bytAviHeader, &H3C, 4)
         Buffer.BlockCopy(bytAllFile, ofs + 20, bytAviHeader, &H90, 4)
-        Buffer.BlockCopy(bytAllFile, ofs + 36, bytAviHeader, DEF_HOF_FCAMADR, 4)
+        Buffer.BlockCopy(bytAllFile, ofs + 36, bytAviHeader, &H40, 4)
         Buffer.BlockCopy(bytAllFile, ofs + 36, bytAviHeader, DEF_AOF_CPADR, 4)
         Buffer.BlockCopy(bytAllFile, ofs + 40, bytAviHeader, &H44, 4)
         Buffer.BlockCopy(bytAllFile, ofs + 40, bytAviHeader, &HB4, 4)
@@ -66,9 +66,9 @@ Partial Module mdlAvi
 
         '**************************************************
         If mintModel = 4 Then
-            ofs = Index + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+            ofs = Index + DEF_HOF_FCAMINF_P4
         Else
-            ofs = Index + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+            ofs = Index + &HC0
         End If
         Select Case pState
             Case 0 'alarm
@@ -185,9 +185,9 @@ Partial Module mdlAvi
 
         Index = BitConverter.ToInt32(bytFileManage, 16 + 24 * pFileNo)
         If mintModel = 4 Then
-            ofs = Index + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+            ofs = Index + DEF_HOF_FCAMINF_P4
         Else
-            ofs = Index + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+            ofs = Index + &HC0
         End If
 
         Select Case pState
@@ -297,7 +297,7 @@ Partial Module mdlAvi
             System.Buffer.BlockCopy(bytAllFile, 512 + .structOfsAdr(0, pNo).intEvent + 4, bytData, 0, UBound(bytData))
 
             '時間
-            If bytData(DEF_HOF_FCAMADR) = &H2 Then
+            If bytData(64) = &H2 Then
                 strJpgName = BitConverter.ToInt16(bytData, 66)
                 For pint = 0 To 4
                     strJpgName = strJpgName & bytData(68 + pint).ToString("00")

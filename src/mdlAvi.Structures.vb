@@ -516,7 +516,7 @@ Partial Module mdlAvi
 
                 '渡す瞬間にDSMをコンコチェックの値に加算　20240819
                 If pbytData(s + &HAB - 4) = 4 Then
-                    If (pbytData(s + &HB0 - 4) And DEF_HOF_FCAMADR) = DEF_HOF_FCAMADR Then JpgComm(I).intDSMNEMUKE = 1    '20240825 眠気
+                    If (pbytData(s + &HB0 - 4) And &H40) = &H40 Then JpgComm(I).intDSMNEMUKE = 1    '20240825 眠気
                     If (pbytData(s + &HB0 - 4) And &H20) = &H20 Then JpgComm(I).intDSMPOSTUR = 1                        '20240825 姿勢
                     If (pbytData(s + &HB0 - 4) And &H10) = &H10 Then JpgComm(I).intDSMEYECLOSE = 1                      '20240825 目とじ
                     If (pbytData(s + &HB0 - 4) And &HF) <> 0 Then JpgComm(I).intDSMDWNSIDE = 1                          '20240825 横向きor下向き

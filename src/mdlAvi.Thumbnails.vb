@@ -370,13 +370,13 @@ Partial Module mdlAvi
             ' × 0x40 = 0x140 (320), or 0x200 (512) when presenting. Other models use 3 × 0x40 =
             ' 0xC0 (192).
             If Sys.intEventState = Sys.SubForm.Frames.Pe Then   'プレゼン時
-                intFrmStart = intFileTop + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + &H60 + &H60
+                intFrmStart = intFileTop + DEF_HOF_FCAMINF_P4 + &H60 + &H60
 
             Else
-                intFrmStart = intFileTop + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+                intFrmStart = intFileTop + DEF_HOF_FCAMINF_P4
             End If
         Else
-            intFrmStart = intFileTop + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+            intFrmStart = intFileTop + &HC0
         End If
 
         'JPGのある位置を計算　（先頭+x2＋y2の位置）
@@ -568,13 +568,13 @@ Partial Module mdlAvi
         '---
         If mintModel = 4 Then
             If Sys.intEventState = Sys.SubForm.Frames.Pe Then   'プレゼン時
-                intFrmStart = intFileTop + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + &H60 + &H60
+                intFrmStart = intFileTop + DEF_HOF_FCAMINF_P4 + &H60 + &H60
 
             Else
-                intFrmStart = intFileTop + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+                intFrmStart = intFileTop + DEF_HOF_FCAMINF_P4
             End If
         Else
-            intFrmStart = intFileTop + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR + DEF_HOF_FCAMADR
+            intFrmStart = intFileTop + &HC0
         End If
 
         'JPGのある位置を計算　（先頭+x2＋y2の位置）
