@@ -40,7 +40,7 @@ Partial Friend Class FrmConfig_Pr4
         blnOddCls = False       '手動走行距離のクリア
         blnEvCancel = False     'イベント設定が変更された場合のフラグ
 
-        If bytSetUp(4) = DEF_UOF_MAXTIM Or bytSetUp(7) = DEF_UOF_MAXTIM Then
+        If bytSetUp(4) = &H55 Or bytSetUp(7) = &H55 Then
             bytSetUp = Nothing
             bytSetUp_Update = Nothing
             bytSetUp = Nothing
@@ -740,7 +740,7 @@ Partial Friend Class FrmConfig_Pr4
                             MessageBoxIcon.Warning, _
                             MessageBoxDefaultButton.Button2) _
                 = Windows.Forms.DialogResult.Yes) Then
-            bytSetUp_Update(4) = DEF_UOF_MAXTIM
+            bytSetUp_Update(4) = &H55
             If intIndex = 3 Then
                 ComboBox1.Enabled = False
             End If
@@ -850,7 +850,7 @@ Partial Friend Class FrmConfig_Pr4
                 wkdt = wkdt Xor bytSetUp_PW(20)     '+1
                 bytSetUp_PW(DEF_UOF_SWEVST) = wkdt Xor bytSetUp_PW(21)
 
-                If SetUp_PW_Set.PWOnOff = DEF_UOF_MAXTIM Then
+                If SetUp_PW_Set.PWOnOff = &H55 Then
 
                     'パスワード１
                     wkdt = SetUp_PW_Set.PWord01

@@ -93,8 +93,8 @@ Partial Class FrmConfig_Pr4
                 ' event again, but the index then matches bytSetUp, so the prompt does not appear
                 ' twice.
                 If MessageBox.Show("設定変更を行うと録画データが消去されます。", "注意", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-                    ' Accepting writes 85 (DEF_UOF_MAXTIM) into bytSetUp_Update(4).
-                    bytSetUp_Update(4) = DEF_UOF_MAXTIM : Exit Sub
+                    ' Accepting writes &H55 into bytSetUp_Update(4).
+                    bytSetUp_Update(4) = &H55 : Exit Sub
                 Else
                     'キャンセルの場合想定外のことが起きるのでは・・・
                     ComboBox20.SelectedIndex = bytSetUp(DEF_UOF_PAKARA) : Exit Sub
@@ -109,7 +109,7 @@ Partial Class FrmConfig_Pr4
         ' This follows the same rule as ComboBox20 but without the radio button lock.
         If ComboBox22.SelectedIndex <> bytSetUp(DEF_UOF_EXTEVT) AndAlso ComboBox22.Equals(sender) AndAlso intAllDataZero <> 1 Then
             If MessageBox.Show("設定変更を行うと録画データが消去されます。", "注意", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-                bytSetUp_Update(4) = DEF_UOF_MAXTIM : Exit Sub
+                bytSetUp_Update(4) = &H55 : Exit Sub
             Else
                 'キャンセルの場合想定外のことが起きるのでは・・・
                 ComboBox22.SelectedIndex = bytSetUp(DEF_UOF_EXTEVT) : Exit Sub

@@ -39,7 +39,7 @@ Partial Friend Class FrmConfig_Pr4
                             If bytSetUp(DEF_UOF_CPULST) <> bytSetUp_Update(DEF_UOF_CPULST) Then
                                 ' This stores the number 85 itself into byte 5. No value is read
                                 ' from offset 85.
-                                bytSetUp_Update(5) = DEF_UOF_MAXTIM   '2018.12.13
+                                bytSetUp_Update(5) = &H55   '2018.12.13
                             End If
                             Exit For
                         End If
@@ -83,7 +83,7 @@ Partial Friend Class FrmConfig_Pr4
                 End If
 
                 ' An 85 in byte 7 overrides the increment above and sets the counter to 1.
-                If bytSetUp_Update(7) = DEF_UOF_MAXTIM Then
+                If bytSetUp_Update(7) = &H55 Then
                     bytSetUp_Update(DEF_UOF_PCSCNT) = 1
                 End If
 
@@ -130,7 +130,7 @@ Partial Friend Class FrmConfig_Pr4
                 ' The check byte at &H7A19 is &HAA Xor byte &H7A14 Xor byte &H7A15. With &H12 and
                 ' &H34 it is &HB8 Xor &H34 = &H8C. It is computed after the other edits, so it
                 ' matches the bytes actually written.
-                If bytSetUp_Update(7) = DEF_UOF_MAXTIM Or intCloseNo = 3 Then  '2018.10.01
+                If bytSetUp_Update(7) = &H55 Or intCloseNo = 3 Then  '2018.10.01
                     '最大速度、または、工場出荷状態設定変更時の有効性の暗号を追加
                     Dim bytData1 As Byte = &HAA
                     bytData1 = bytData1 Xor bytSetUp_Update(&H7A14)

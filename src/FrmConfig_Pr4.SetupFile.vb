@@ -12,11 +12,11 @@ Partial Friend Class FrmConfig_Pr4
     '======================================================================================
     Private Sub BtnSetInit_Click(sender As System.Object, e As System.EventArgs) Handles BtnSetInit.Click
         blnEvCancel = True
-        ' The factory reset marks bytes 4, 5 and 7 with DEF_UOF_MAXTIM before the defaults are
+        ' The factory reset marks bytes 4, 5 and 7 with &H55 before the defaults are
         ' applied. PrFncCheckSetUp later reads 4 and 7 as password flags.
-        bytSetUp_Update(4) = DEF_UOF_MAXTIM
-        bytSetUp_Update(5) = DEF_UOF_MAXTIM
-        bytSetUp_Update(7) = DEF_UOF_MAXTIM
+        bytSetUp_Update(4) = &H55
+        bytSetUp_Update(5) = &H55
+        bytSetUp_Update(7) = &H55
         '--- 初期化 ---
         Call PrSubSetInitSetting()
 
@@ -136,7 +136,7 @@ Partial Friend Class FrmConfig_Pr4
     '======================================================================================
     Private Sub BtnSetDataClr_Click(sender As System.Object, e As System.EventArgs) Handles BtnSetDataClr.Click
 
-        bytSetUp_Update(4) = DEF_UOF_MAXTIM
+        bytSetUp_Update(4) = &H55
 
         '--- 走行日誌データクリア時初期化させる処理を組込む ---
         intDspAbort = 1
@@ -154,7 +154,7 @@ Partial Friend Class FrmConfig_Pr4
     '======================================================================================
     Public Sub PuSubSetPassNG_Clr()
 
-        bytSetUp_Update(4) = DEF_UOF_MAXTIM
+        bytSetUp_Update(4) = &H55
         ' Can be called from outside the form. It marks byte 4 and closes with code 3.
         intCloseNo = 3
 
@@ -269,8 +269,8 @@ Partial Friend Class FrmConfig_Pr4
                     strc = "車速パルス"
             End Select
 
-            ' When byte 5 holds DEF_UOF_MAXTIM, "判定中" is shown whatever the pulse code is.
-            If bytSetUp(5) = DEF_UOF_MAXTIM Then
+            ' When byte 5 holds &H55, "判定中" is shown whatever the pulse code is.
+            If bytSetUp(5) = &H55 Then
                 strc = "判定中"
             End If
 
@@ -314,7 +314,7 @@ Partial Friend Class FrmConfig_Pr4
                     strc = "車速パルス"
             End Select
 
-            If bytSetUp(5) = DEF_UOF_MAXTIM Then
+            If bytSetUp(5) = &H55 Then
                 strc = "判定中"
             End If
 
@@ -684,16 +684,16 @@ Partial Friend Class FrmConfig_Pr4
         End If
 
         ' Bytes 7, 4 and 8 of the setup are read as password flags for the log entry.
-        ' BtnSetInit_Click sets 4 and 7 to DEF_UOF_MAXTIM before the log is written.
-        If bytSetUp_Update(7) = DEF_UOF_MAXTIM Then         ' パスワード当初無しの場合　（戻り値 Or 16）
+        ' BtnSetInit_Click sets 4 and 7 to &H55 before the log is written.
+        If bytSetUp_Update(7) = &H55 Then         ' パスワード当初無しの場合　（戻り値 Or 16）
             bytRet = bytRet Or 16
         End If
 
-        If bytSetUp_Update(4) = DEF_UOF_MAXTIM Then         ' パスワード全記録 　（戻り値 Or 32）
+        If bytSetUp_Update(4) = &H55 Then         ' パスワード全記録 　（戻り値 Or 32）
             bytRet = bytRet Or DEF_UOF_SRECON
         End If
 
-        If bytSetUp_Update(8) = DEF_UOF_MAXTIM Then         ' パスワード衝撃検知　（戻り値 Or 64）
+        If bytSetUp_Update(8) = &H55 Then         ' パスワード衝撃検知　（戻り値 Or 64）
             bytRet = bytRet Or 64
         End If
 
@@ -713,7 +713,7 @@ Partial Friend Class FrmConfig_Pr4
 
             With SetUp_PW_Set
 
-                If .PWOnOff = DEF_UOF_MAXTIM Then
+                If .PWOnOff = &H55 Then
 
                     ' Password bytes go to entry offsets +10, +11, +14 and +15. Bytes 10 and 11 of
                     ' the date block are always zero, so nothing dated is lost. With any other
