@@ -179,7 +179,7 @@ Partial Class FrmConfig_Pr4
         Me.Btn_Close.ForeColor = System.Drawing.SystemColors.Control
         Me.Btn_Close.Location = New System.Drawing.Point(824, 65)
         Me.Btn_Close.Name = "Btn_Close"
-        Me.Btn_Close.Size = New System.Drawing.Size(DEF_UOF_EXTEVT, DEF_UOF_12TANA)
+        Me.Btn_Close.Size = New System.Drawing.Size(90, 37)
         Me.Btn_Close.TabIndex = 0
         Me.Btn_Close.Text = "閉じる"
         Me.Btn_Close.UseVisualStyleBackColor = False
@@ -191,8 +191,8 @@ Partial Class FrmConfig_Pr4
         Me.BtnSetPass.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.BtnSetPass.Location = New System.Drawing.Point(734, 230)
         Me.BtnSetPass.Name = "BtnSetPass"
-        Me.BtnSetPass.Size = New System.Drawing.Size(180, DEF_UOF_OILANA)
-        Me.BtnSetPass.TabIndex = DEF_UOF_ALLREC
+        Me.BtnSetPass.Size = New System.Drawing.Size(180, 39)
+        Me.BtnSetPass.TabIndex = 29
         Me.BtnSetPass.Text = "パスワード"
         Me.BtnSetPass.UseVisualStyleBackColor = True
         '
@@ -203,8 +203,8 @@ Partial Class FrmConfig_Pr4
         Me.BtnSetInit.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.BtnSetInit.Location = New System.Drawing.Point(734, 369)
         Me.BtnSetInit.Name = "BtnSetInit"
-        Me.BtnSetInit.Size = New System.Drawing.Size(180, DEF_UOF_OILANA)
-        Me.BtnSetInit.TabIndex = DEF_UOF_RECSIZ
+        Me.BtnSetInit.Size = New System.Drawing.Size(180, 39)
+        Me.BtnSetInit.TabIndex = 30
         Me.BtnSetInit.Text = "工場出荷時に戻す"
         Me.BtnSetInit.UseVisualStyleBackColor = True
         '
@@ -215,8 +215,8 @@ Partial Class FrmConfig_Pr4
         Me.BtnSetDataClr.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.BtnSetDataClr.Location = New System.Drawing.Point(734, 324)
         Me.BtnSetDataClr.Name = "BtnSetDataClr"
-        Me.BtnSetDataClr.Size = New System.Drawing.Size(180, DEF_UOF_OILANA)
-        Me.BtnSetDataClr.TabIndex = DEF_UOF_RECFLM
+        Me.BtnSetDataClr.Size = New System.Drawing.Size(180, 39)
+        Me.BtnSetDataClr.TabIndex = 31
         Me.BtnSetDataClr.Text = "録画データ消去"
         Me.BtnSetDataClr.UseVisualStyleBackColor = True
         '
@@ -253,7 +253,7 @@ Partial Class FrmConfig_Pr4
         Me.Panel34.Controls.Add(Me.Panel3)
         Me.Panel34.Controls.Add(Me.Panel2)
         Me.Panel34.Controls.Add(Me.Panel1)
-        Me.Panel34.Location = New System.Drawing.Point(DEF_UOF_LEDSET, DEF_UOF_OILODO)
+        Me.Panel34.Location = New System.Drawing.Point(35, 40)
         Me.Panel34.Name = "Panel34"
         Me.Panel34.Size = New System.Drawing.Size(689, 506)
         Me.Panel34.TabIndex = 52
@@ -273,7 +273,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox9.FormattingEnabled = True
         Me.ComboBox9.Location = New System.Drawing.Point(150, 10)
         Me.ComboBox9.Name = "ComboBox9"
-        Me.ComboBox9.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox9.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox9.TabIndex = 6
         '
         'Label20
@@ -304,7 +304,7 @@ Partial Class FrmConfig_Pr4
         Me.BtnClrOdd.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.BtnClrOdd.Location = New System.Drawing.Point(240, 6)
         Me.BtnClrOdd.Name = "BtnClrOdd"
-        Me.BtnClrOdd.Size = New System.Drawing.Size(54, DEF_UOF_RECSIZ)
+        Me.BtnClrOdd.Size = New System.Drawing.Size(54, 30)
         Me.BtnClrOdd.TabIndex = 6
         Me.BtnClrOdd.Text = "クリア"
         Me.BtnClrOdd.UseVisualStyleBackColor = True
@@ -327,7 +327,7 @@ Partial Class FrmConfig_Pr4
         Me.Label12.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.Label12.Location = New System.Drawing.Point(5, 10)
         Me.Label12.Name = "Label12"
-        Me.Label12.Size = New System.Drawing.Size(DEF_UOF_MAXTIM, 19)
+        Me.Label12.Size = New System.Drawing.Size(85, 19)
         Me.Label12.TabIndex = 4
         Me.Label12.Text = "走行距離"
         '
@@ -372,7 +372,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton16.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton16.Location = New System.Drawing.Point(208, 10)
         Me.RadioButton16.Name = "RadioButton16"
-        Me.RadioButton16.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton16.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton16.TabIndex = 6
         Me.RadioButton16.Text = "Off"
         Me.RadioButton16.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -387,7 +387,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton15.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton15.Location = New System.Drawing.Point(130, 10)
         Me.RadioButton15.Name = "RadioButton15"
-        Me.RadioButton15.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton15.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton15.TabIndex = 5
         Me.RadioButton15.TabStop = True
         Me.RadioButton15.Text = "On"
@@ -401,7 +401,7 @@ Partial Class FrmConfig_Pr4
         Me.Label17.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.Label17.Location = New System.Drawing.Point(5, 10)
         Me.Label17.Name = "Label17"
-        Me.Label17.Size = New System.Drawing.Size(DEF_UOF_RECFMP, 19)
+        Me.Label17.Size = New System.Drawing.Size(80, 19)
         Me.Label17.TabIndex = 4
         Me.Label17.Text = "エコモード"
         '
@@ -430,7 +430,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox8.FormattingEnabled = True
         Me.ComboBox8.Location = New System.Drawing.Point(150, 10)
         Me.ComboBox8.Name = "ComboBox8"
-        Me.ComboBox8.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox8.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox8.TabIndex = 12
         '
         'Label16
@@ -463,7 +463,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton14.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton14.Location = New System.Drawing.Point(208, 10)
         Me.RadioButton14.Name = "RadioButton14"
-        Me.RadioButton14.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton14.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton14.TabIndex = 6
         Me.RadioButton14.Text = "Off"
         Me.RadioButton14.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -478,7 +478,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton13.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton13.Location = New System.Drawing.Point(130, 10)
         Me.RadioButton13.Name = "RadioButton13"
-        Me.RadioButton13.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton13.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton13.TabIndex = 5
         Me.RadioButton13.TabStop = True
         Me.RadioButton13.Text = "On"
@@ -521,7 +521,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox7.FormattingEnabled = True
         Me.ComboBox7.Location = New System.Drawing.Point(150, 10)
         Me.ComboBox7.Name = "ComboBox7"
-        Me.ComboBox7.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox7.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox7.TabIndex = 11
         '
         'Label14
@@ -560,7 +560,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox6.FormattingEnabled = True
         Me.ComboBox6.Location = New System.Drawing.Point(150, 10)
         Me.ComboBox6.Name = "ComboBox6"
-        Me.ComboBox6.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox6.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox6.TabIndex = 10
         '
         'Label13
@@ -599,7 +599,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox5.FormattingEnabled = True
         Me.ComboBox5.Location = New System.Drawing.Point(150, 10)
         Me.ComboBox5.Name = "ComboBox5"
-        Me.ComboBox5.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox5.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox5.TabIndex = 9
         '
         'Label11
@@ -631,7 +631,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton12.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton12.Location = New System.Drawing.Point(208, 10)
         Me.RadioButton12.Name = "RadioButton12"
-        Me.RadioButton12.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton12.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton12.TabIndex = 6
         Me.RadioButton12.Text = "Off"
         Me.RadioButton12.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -646,7 +646,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton11.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton11.Location = New System.Drawing.Point(130, 10)
         Me.RadioButton11.Name = "RadioButton11"
-        Me.RadioButton11.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton11.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton11.TabIndex = 5
         Me.RadioButton11.TabStop = True
         Me.RadioButton11.Text = "On"
@@ -660,7 +660,7 @@ Partial Class FrmConfig_Pr4
         Me.Label10.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.Label10.Location = New System.Drawing.Point(5, 10)
         Me.Label10.Name = "Label10"
-        Me.Label10.Size = New System.Drawing.Size(DEF_UOF_RECFMP, 19)
+        Me.Label10.Size = New System.Drawing.Size(80, 19)
         Me.Label10.TabIndex = 4
         Me.Label10.Text = "威嚇LED"
         '
@@ -679,7 +679,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox4.FormattingEnabled = True
         Me.ComboBox4.Location = New System.Drawing.Point(150, 10)
         Me.ComboBox4.Name = "ComboBox4"
-        Me.ComboBox4.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox4.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox4.TabIndex = 8
         '
         'Label9
@@ -718,7 +718,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox3.FormattingEnabled = True
         Me.ComboBox3.Location = New System.Drawing.Point(150, 10)
         Me.ComboBox3.Name = "ComboBox3"
-        Me.ComboBox3.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox3.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox3.TabIndex = 7
         '
         'Label8
@@ -728,7 +728,7 @@ Partial Class FrmConfig_Pr4
         Me.Label8.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.Label8.Location = New System.Drawing.Point(5, 10)
         Me.Label8.Name = "Label8"
-        Me.Label8.Size = New System.Drawing.Size(DEF_UOF_ECOMOD, 19)
+        Me.Label8.Size = New System.Drawing.Size(47, 19)
         Me.Label8.TabIndex = 4
         Me.Label8.Text = "音量"
         '
@@ -750,7 +750,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton10.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton10.Location = New System.Drawing.Point(208, 10)
         Me.RadioButton10.Name = "RadioButton10"
-        Me.RadioButton10.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton10.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton10.TabIndex = 6
         Me.RadioButton10.Text = "Off"
         Me.RadioButton10.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -765,7 +765,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton9.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton9.Location = New System.Drawing.Point(130, 10)
         Me.RadioButton9.Name = "RadioButton9"
-        Me.RadioButton9.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton9.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton9.TabIndex = 5
         Me.RadioButton9.TabStop = True
         Me.RadioButton9.Text = "On"
@@ -779,7 +779,7 @@ Partial Class FrmConfig_Pr4
         Me.Label7.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.Label7.Location = New System.Drawing.Point(5, 10)
         Me.Label7.Name = "Label7"
-        Me.Label7.Size = New System.Drawing.Size(DEF_UOF_MAXTIM, 19)
+        Me.Label7.Size = New System.Drawing.Size(85, 19)
         Me.Label7.TabIndex = 4
         Me.Label7.Text = "音声録音"
         '
@@ -798,7 +798,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox2.FormattingEnabled = True
         Me.ComboBox2.Location = New System.Drawing.Point(150, 10)
         Me.ComboBox2.Name = "ComboBox2"
-        Me.ComboBox2.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox2.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox2.TabIndex = 6
         '
         'Label6
@@ -827,7 +827,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox1.FormattingEnabled = True
         Me.ComboBox1.Location = New System.Drawing.Point(150, 10)
         Me.ComboBox1.Name = "ComboBox1"
-        Me.ComboBox1.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox1.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox1.TabIndex = 5
         '
         'Label5
@@ -837,7 +837,7 @@ Partial Class FrmConfig_Pr4
         Me.Label5.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.Label5.Location = New System.Drawing.Point(5, 10)
         Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(DEF_UOF_MAXTIM, 19)
+        Me.Label5.Size = New System.Drawing.Size(85, 19)
         Me.Label5.TabIndex = 4
         Me.Label5.Text = "衝撃感度"
         '
@@ -859,7 +859,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton8.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton8.Location = New System.Drawing.Point(208, 10)
         Me.RadioButton8.Name = "RadioButton8"
-        Me.RadioButton8.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton8.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton8.TabIndex = 6
         Me.RadioButton8.Text = "Off"
         Me.RadioButton8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -874,7 +874,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton7.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton7.Location = New System.Drawing.Point(130, 10)
         Me.RadioButton7.Name = "RadioButton7"
-        Me.RadioButton7.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton7.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton7.TabIndex = 5
         Me.RadioButton7.TabStop = True
         Me.RadioButton7.Text = "On"
@@ -888,7 +888,7 @@ Partial Class FrmConfig_Pr4
         Me.Label4.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.Label4.Location = New System.Drawing.Point(5, 10)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(DEF_UOF_MAXTIM, 19)
+        Me.Label4.Size = New System.Drawing.Size(85, 19)
         Me.Label4.TabIndex = 4
         Me.Label4.Text = "常時録画"
         '
@@ -910,7 +910,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton6.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton6.Location = New System.Drawing.Point(208, 10)
         Me.RadioButton6.Name = "RadioButton6"
-        Me.RadioButton6.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton6.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton6.TabIndex = 6
         Me.RadioButton6.Text = "Off"
         Me.RadioButton6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -925,7 +925,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton5.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton5.Location = New System.Drawing.Point(130, 10)
         Me.RadioButton5.Name = "RadioButton5"
-        Me.RadioButton5.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton5.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton5.TabIndex = 5
         Me.RadioButton5.TabStop = True
         Me.RadioButton5.Text = "On"
@@ -939,7 +939,7 @@ Partial Class FrmConfig_Pr4
         Me.Label3.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.Label3.Location = New System.Drawing.Point(5, 10)
         Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(DEF_UOF_MAXTIM, 19)
+        Me.Label3.Size = New System.Drawing.Size(85, 19)
         Me.Label3.TabIndex = 4
         Me.Label3.Text = "速度超過"
         '
@@ -951,7 +951,7 @@ Partial Class FrmConfig_Pr4
         Me.Panel2.Location = New System.Drawing.Point(15, 66)
         Me.Panel2.Name = "Panel2"
         Me.Panel2.Size = New System.Drawing.Size(320, 42)
-        Me.Panel2.TabIndex = DEF_UOF_ECOMOD
+        Me.Panel2.TabIndex = 47
         '
         'RadioButton4
         '
@@ -962,7 +962,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton4.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton4.Location = New System.Drawing.Point(208, 10)
         Me.RadioButton4.Name = "RadioButton4"
-        Me.RadioButton4.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton4.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton4.TabIndex = 6
         Me.RadioButton4.Text = "Off"
         Me.RadioButton4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -977,7 +977,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton3.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton3.Location = New System.Drawing.Point(130, 10)
         Me.RadioButton3.Name = "RadioButton3"
-        Me.RadioButton3.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton3.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton3.TabIndex = 5
         Me.RadioButton3.TabStop = True
         Me.RadioButton3.Text = "On"
@@ -1003,7 +1003,7 @@ Partial Class FrmConfig_Pr4
         Me.Panel1.Location = New System.Drawing.Point(15, 18)
         Me.Panel1.Name = "Panel1"
         Me.Panel1.Size = New System.Drawing.Size(320, 42)
-        Me.Panel1.TabIndex = DEF_UOF_SPDALM
+        Me.Panel1.TabIndex = 46
         '
         'RadioButton2
         '
@@ -1013,7 +1013,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton2.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton2.Location = New System.Drawing.Point(208, 10)
         Me.RadioButton2.Name = "RadioButton2"
-        Me.RadioButton2.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton2.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton2.TabIndex = 6
         Me.RadioButton2.Text = "Off"
         Me.RadioButton2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -1028,7 +1028,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton1.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton1.Location = New System.Drawing.Point(130, 10)
         Me.RadioButton1.Name = "RadioButton1"
-        Me.RadioButton1.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton1.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton1.TabIndex = 5
         Me.RadioButton1.TabStop = True
         Me.RadioButton1.Text = "On"
@@ -1063,7 +1063,7 @@ Partial Class FrmConfig_Pr4
         Me.Panel35.Controls.Add(Me.Panel23)
         Me.Panel35.Controls.Add(Me.Panel19)
         Me.Panel35.Controls.Add(Me.Panel20)
-        Me.Panel35.Location = New System.Drawing.Point(DEF_UOF_LEDSET, 614)
+        Me.Panel35.Location = New System.Drawing.Point(35, 614)
         Me.Panel35.Name = "Panel35"
         Me.Panel35.Size = New System.Drawing.Size(689, 506)
         Me.Panel35.TabIndex = 53
@@ -1086,7 +1086,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton22.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton22.Location = New System.Drawing.Point(238, 10)
         Me.RadioButton22.Name = "RadioButton22"
-        Me.RadioButton22.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton22.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton22.TabIndex = 6
         Me.RadioButton22.Text = "Off"
         Me.RadioButton22.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -1101,7 +1101,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton21.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton21.Location = New System.Drawing.Point(160, 10)
         Me.RadioButton21.Name = "RadioButton21"
-        Me.RadioButton21.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton21.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton21.TabIndex = 5
         Me.RadioButton21.TabStop = True
         Me.RadioButton21.Text = "On"
@@ -1115,7 +1115,7 @@ Partial Class FrmConfig_Pr4
         Me.Label36.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.Label36.Location = New System.Drawing.Point(5, 10)
         Me.Label36.Name = "Label36"
-        Me.Label36.Size = New System.Drawing.Size(DEF_UOF_MAXTIM, 19)
+        Me.Label36.Size = New System.Drawing.Size(85, 19)
         Me.Label36.TabIndex = 4
         Me.Label36.Text = "駐車録画"
         '
@@ -1134,7 +1134,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox22.FormattingEnabled = True
         Me.ComboBox22.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox22.Name = "ComboBox22"
-        Me.ComboBox22.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox22.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox22.TabIndex = 6
         '
         'Label35
@@ -1166,7 +1166,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton20.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton20.Location = New System.Drawing.Point(238, 10)
         Me.RadioButton20.Name = "RadioButton20"
-        Me.RadioButton20.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton20.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton20.TabIndex = 6
         Me.RadioButton20.Text = "Low"
         Me.RadioButton20.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -1181,7 +1181,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton19.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton19.Location = New System.Drawing.Point(160, 10)
         Me.RadioButton19.Name = "RadioButton19"
-        Me.RadioButton19.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton19.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton19.TabIndex = 5
         Me.RadioButton19.TabStop = True
         Me.RadioButton19.Text = "High"
@@ -1214,7 +1214,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox19.FormattingEnabled = True
         Me.ComboBox19.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox19.Name = "ComboBox19"
-        Me.ComboBox19.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox19.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox19.TabIndex = 5
         '
         'Label31
@@ -1243,7 +1243,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox18.FormattingEnabled = True
         Me.ComboBox18.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox18.Name = "ComboBox18"
-        Me.ComboBox18.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox18.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox18.TabIndex = 6
         '
         'Label30
@@ -1272,7 +1272,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox20.FormattingEnabled = True
         Me.ComboBox20.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox20.Name = "ComboBox20"
-        Me.ComboBox20.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox20.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox20.TabIndex = 6
         '
         'Label32
@@ -1301,7 +1301,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox16.FormattingEnabled = True
         Me.ComboBox16.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox16.Name = "ComboBox16"
-        Me.ComboBox16.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox16.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox16.TabIndex = 6
         '
         'Label28
@@ -1330,7 +1330,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox21.FormattingEnabled = True
         Me.ComboBox21.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox21.Name = "ComboBox21"
-        Me.ComboBox21.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox21.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox21.TabIndex = 6
         '
         'Label33
@@ -1359,7 +1359,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox15.FormattingEnabled = True
         Me.ComboBox15.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox15.Name = "ComboBox15"
-        Me.ComboBox15.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox15.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox15.TabIndex = 5
         '
         'Label27
@@ -1388,7 +1388,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox17.FormattingEnabled = True
         Me.ComboBox17.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox17.Name = "ComboBox17"
-        Me.ComboBox17.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox17.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox17.TabIndex = 6
         '
         'Label29
@@ -1420,7 +1420,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton18.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton18.Location = New System.Drawing.Point(238, 10)
         Me.RadioButton18.Name = "RadioButton18"
-        Me.RadioButton18.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton18.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton18.TabIndex = 6
         Me.RadioButton18.Text = "Off"
         Me.RadioButton18.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -1435,7 +1435,7 @@ Partial Class FrmConfig_Pr4
         Me.RadioButton17.ForeColor = System.Drawing.SystemColors.Control
         Me.RadioButton17.Location = New System.Drawing.Point(160, 10)
         Me.RadioButton17.Name = "RadioButton17"
-        Me.RadioButton17.Size = New System.Drawing.Size(68, DEF_UOF_PCSCNT)
+        Me.RadioButton17.Size = New System.Drawing.Size(68, 24)
         Me.RadioButton17.TabIndex = 5
         Me.RadioButton17.TabStop = True
         Me.RadioButton17.Text = "On"
@@ -1468,7 +1468,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox13.FormattingEnabled = True
         Me.ComboBox13.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox13.Name = "ComboBox13"
-        Me.ComboBox13.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox13.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox13.TabIndex = 6
         '
         'Label24
@@ -1497,7 +1497,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox14.FormattingEnabled = True
         Me.ComboBox14.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox14.Name = "ComboBox14"
-        Me.ComboBox14.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox14.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox14.TabIndex = 6
         '
         'Label25
@@ -1526,7 +1526,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox10.FormattingEnabled = True
         Me.ComboBox10.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox10.Name = "ComboBox10"
-        Me.ComboBox10.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox10.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox10.TabIndex = 6
         '
         'Label21
@@ -1555,7 +1555,7 @@ Partial Class FrmConfig_Pr4
         Me.ComboBox11.FormattingEnabled = True
         Me.ComboBox11.Location = New System.Drawing.Point(180, 10)
         Me.ComboBox11.Name = "ComboBox11"
-        Me.ComboBox11.Size = New System.Drawing.Size(126, DEF_UOF_PCSCNT)
+        Me.ComboBox11.Size = New System.Drawing.Size(126, 24)
         Me.ComboBox11.TabIndex = 6
         '
         'Label22
@@ -1577,7 +1577,7 @@ Partial Class FrmConfig_Pr4
         Me.btnPage.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.btnPage.Location = New System.Drawing.Point(299, 552)
         Me.btnPage.Name = "btnPage"
-        Me.btnPage.Size = New System.Drawing.Size(151, DEF_UOF_OILODO)
+        Me.btnPage.Size = New System.Drawing.Size(151, 40)
         Me.btnPage.TabIndex = 54
         Me.btnPage.Text = "次の設定へ"
         Me.btnPage.UseVisualStyleBackColor = False
@@ -1600,7 +1600,7 @@ Partial Class FrmConfig_Pr4
         Me.Label37.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.Label37.Location = New System.Drawing.Point(876, 9)
         Me.Label37.Name = "Label37"
-        Me.Label37.Size = New System.Drawing.Size(DEF_UOF_OILCHG, 13)
+        Me.Label37.Size = New System.Drawing.Size(38, 13)
         Me.Label37.TabIndex = 56
         Me.Label37.Text = "00.00"
         '
