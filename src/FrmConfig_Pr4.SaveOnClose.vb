@@ -48,10 +48,10 @@ Partial Friend Class FrmConfig_Pr4
 
                 If txtSdName.Text <> strSave_SdName Then
                     Call PrSubGet_Input_SdName()
-                    ' The four bytes written are &H44, &H33, &H22 (34) and &H11, in that order.
+                    ' The four bytes written are &H44, &H33, &H22 and &H11, in that order.
                     bytSetUp_Update(&HA3F8) = &H44
                     bytSetUp_Update(&HA3F9) = &H33
-                    bytSetUp_Update(&HA3FA) = DEF_UOF_CPULST
+                    bytSetUp_Update(&HA3FA) = &H22
                     bytSetUp_Update(&HA3FB) = &H11
                     intLoop2 = intLoop2 + 4
                 End If
