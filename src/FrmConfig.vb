@@ -397,13 +397,13 @@ Friend Class FrmConfig
         Erase bytdata
 
         ' Pasted text bypasses txtSdName_KeyPress, so this check still has to cut long names.
-        If mLenB(txtSdName.Text) <= DEF_UOF_SRECON Then
+        If mLenB(txtSdName.Text) <= &H20 Then
             strSDNA = txtSdName.Text
             bytSet = UnicodeEncoding.Unicode.GetBytes(strSDNA)
         Else
-            strSDNA = mMidB(txtSdName.Text, 0, DEF_UOF_SRECON)
+            strSDNA = mMidB(txtSdName.Text, 0, &H20)
             bytSet = UnicodeEncoding.Unicode.GetBytes(strSDNA)
-            If Not txtSdName.Text.StartsWith(strSDNA, StringComparison.Ordinal) Then strSDNA = mMidB(txtSdName.Text, 0, DEF_UOF_RECFLM)
+            If Not txtSdName.Text.StartsWith(strSDNA, StringComparison.Ordinal) Then strSDNA = mMidB(txtSdName.Text, 0, &H1F)
             bytSet = UnicodeEncoding.Unicode.GetBytes(strSDNA)
         End If
         BlockCopy(bytSet, 0, bytSetUp_Update, DEF_UOF_SDNADR, bytSet.Length)
@@ -678,7 +678,7 @@ Friend Class FrmConfig
         End Select
         ' The count is of the text before this key, so a two-byte character typed at 31 bytes ends
         ' at 33.
-        If System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(txtSdName.Text) >= DEF_UOF_SRECON Then
+        If System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(txtSdName.Text) >= &H20 Then
             '2バイト文字を入力後、バックスペースで消去できます
             If Asc(e.KeyChar) <> 8 Then
                 '入力された文字を無効にする

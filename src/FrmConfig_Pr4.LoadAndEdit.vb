@@ -477,16 +477,16 @@ Partial Friend Class FrmConfig_Pr4
         Erase bytName
 
         'UTF16の文字列をByte配列に取り出す
-        If mLenB(txtSdName.Text) <= DEF_UOF_SRECON Then
+        If mLenB(txtSdName.Text) <= &H20 Then
 
             strValue = txtSdName.Text
             bytWork = System.Text.Encoding.Unicode.GetBytes(strValue)
         Else
-            strValue = mMidB(txtSdName.Text, 0, DEF_UOF_SRECON)
+            strValue = mMidB(txtSdName.Text, 0, &H20)
             '文字型に戻してから書庫名長を超えていないかを調べ
             bytWork = System.Text.Encoding.Unicode.GetBytes(strValue)
             If Not txtSdName.Text.StartsWith(strValue, StringComparison.Ordinal) Then
-                strValue = mMidB(txtSdName.Text, 0, DEF_UOF_RECFLM)
+                strValue = mMidB(txtSdName.Text, 0, &H1F)
             End If
             bytWork = System.Text.Encoding.Unicode.GetBytes(strValue)
         End If

@@ -228,7 +228,7 @@ Partial Friend Class FrmConfig_Pr4
                 ' The limit is counted in Shift_JIS bytes, so a full-width character uses two
                 ' bytes and half-width katakana uses one. Only the text already typed is counted,
                 ' not the key being pressed.
-                If System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(txtSdName.Text) >= DEF_UOF_SRECON Then
+                If System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(txtSdName.Text) >= &H20 Then
                     e.Handled = True
                 End If
         End Select
@@ -690,7 +690,7 @@ Partial Friend Class FrmConfig_Pr4
         End If
 
         If bytSetUp_Update(4) = &H55 Then         ' パスワード全記録 　（戻り値 Or 32）
-            bytRet = bytRet Or DEF_UOF_SRECON
+            bytRet = bytRet Or 32
         End If
 
         If bytSetUp_Update(8) = &H55 Then         ' パスワード衝撃検知　（戻り値 Or 64）
