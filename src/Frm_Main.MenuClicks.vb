@@ -109,14 +109,14 @@ Partial Public Class Frm_Main
                     End If
 
                     Dim thumbnail_DataPath As String                    '--- set form '-- Shuusei 12/02 --
-                    ' The data file's folder is the value divided by POSITIONBIAS and truncated.
+                    ' The data file's folder is the value divided by 100 and truncated.
                     ' Its name is the value Mod 100, so a value of 1234 gives 34.dat. Categories 0
                     ' and 6 use intStart; the others use intEvent.
                     If intIndexNo = 0 Or intIndexNo = 6 Then            '-- Shuusei 12/02 --
                         '---  サムネール用データファイル名生成 ---        '-- Shuusei 12/02 --
-                        thumbnail_DataPath = Sys.strRootDir + Int(Sys.structFileNo(0, Sys.MkAvi.intArrayNo).intStart / POSITIONBIAS).ToString + "\" + Int(Sys.structFileNo(0, Sys.MkAvi.intArrayNo).intStart Mod 100).ToString + ".dat" '-- Shuusei 12/02 --
+                        thumbnail_DataPath = Sys.strRootDir + Int(Sys.structFileNo(0, Sys.MkAvi.intArrayNo).intStart / 100).ToString + "\" + Int(Sys.structFileNo(0, Sys.MkAvi.intArrayNo).intStart Mod 100).ToString + ".dat" '-- Shuusei 12/02 --
                     Else                                                '-- Shuusei 12/02 --
-                        thumbnail_DataPath = Sys.strRootDir + Int(Sys.structFileNo(0, Sys.MkAvi.intArrayNo).intEvent / POSITIONBIAS).ToString + "\" + Int(Sys.structFileNo(0, Sys.MkAvi.intArrayNo).intEvent Mod 100).ToString + ".dat" '-- Shuusei 12/02 --
+                        thumbnail_DataPath = Sys.strRootDir + Int(Sys.structFileNo(0, Sys.MkAvi.intArrayNo).intEvent / 100).ToString + "\" + Int(Sys.structFileNo(0, Sys.MkAvi.intArrayNo).intEvent Mod 100).ToString + ".dat" '-- Shuusei 12/02 --
                     End If                                              '-- Shuusei 12/02 --
                     Try
                         ' Image.FromFile keeps its file locked until the image is disposed, so the

@@ -94,19 +94,19 @@ Partial Public Class Frm_Main
                 'フォルダ名
                 If i = 0 Then
                     ' Categories 0 and 6 are keyed by intStart. All other categories use intEvent.
-                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intStart / POSITIONBIAS) & "\" & Int(Sys.structFileNo(0, j).intStart Mod 100) & ".dat"
+                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intStart / 100) & "\" & Int(Sys.structFileNo(0, j).intStart Mod 100) & ".dat"
 
                     'サムネイル　ファイル名生成
                     strAllTitle_Al(j) = mdlAvi.PuFncGetAviName(strFileName, Sys.structFileNo(0, j).intStart, pintType, j) '2014/02/26
 
                 ElseIf i = 6 Then
-                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intStart / POSITIONBIAS) & "\" & Int(Sys.structFileNo(0, j).intStart Mod 100) & ".dat"
+                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intStart / 100) & "\" & Int(Sys.structFileNo(0, j).intStart Mod 100) & ".dat"
 
                     'サムネイル　ファイル名生成
                     strAllTitle_Pa(j) = mdlAvi.PuFncGetAviName(strFileName, Sys.structFileNo(0, j).intStart, pintType, j) '2014/02/26
 
                 Else
-                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intEvent / POSITIONBIAS) & "\" & Int(Sys.structFileNo(0, j).intEvent Mod 100) & ".dat"
+                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intEvent / 100) & "\" & Int(Sys.structFileNo(0, j).intEvent Mod 100) & ".dat"
 
                     'サムネイル　ファイル名生成
                     If i = 1 Then
@@ -161,7 +161,7 @@ Partial Public Class Frm_Main
             If Sys.strPersonalDir = Nothing Then
                 'フォルダ名
                 If i = 0 Then
-                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intStart / POSITIONBIAS) & "\" & Int(Sys.structFileNo(0, j).intStart Mod 100) & ".dat"
+                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intStart / 100) & "\" & Int(Sys.structFileNo(0, j).intStart Mod 100) & ".dat"
 
                     'サムネイル作成ｍｊｐ
                     'サムネイル　ＡＶＩファイル作成
@@ -171,7 +171,7 @@ Partial Public Class Frm_Main
                     Me.Invoke(New SetDelegate(AddressOf PrSubMakeDspData_Thumbnail), i)
 
                 ElseIf i = 6 Then
-                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intStart / POSITIONBIAS) & "\" & Int(Sys.structFileNo(0, j).intStart Mod 100) & ".dat"
+                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intStart / 100) & "\" & Int(Sys.structFileNo(0, j).intStart Mod 100) & ".dat"
 
                     'サムネイル作成ｍｊｐ
                     'サムネイル　ＡＶＩファイル作成
@@ -179,7 +179,7 @@ Partial Public Class Frm_Main
                     Me.Invoke(New SetDelegate(AddressOf PrSubMakeDspData_Thumbnail), i)
 
                 Else
-                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intEvent / POSITIONBIAS) & "\" & Int(Sys.structFileNo(0, j).intEvent Mod 100) & ".dat"
+                    strFileName = strFileName & Int(Sys.structFileNo(0, j).intEvent / 100) & "\" & Int(Sys.structFileNo(0, j).intEvent Mod 100) & ".dat"
 
                     If i = 1 Then
                         'サムネイル作成

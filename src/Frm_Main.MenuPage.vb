@@ -763,16 +763,16 @@ Partial Public Class Frm_Main
                 With mdlAvi.Sys.MkAvi
                     If Not PrFncChkExistThumbnail(intDirNo, mdlAvi.Sys.strAllTitle(.intArrayNo)) Then
                         If intDirNo = 0 Or intDirNo = 6 Then
-                            ' The folder is the position divided by POSITIONBIAS and truncated by
+                            ' The folder is the position divided by 100 and truncated by
                             ' Int. The file name is the position Mod 100. Types 0 and 6 use
                             ' intStart, the others use intEvent.
                             PrVarDatfilepath = mdlAvi.Sys.strRootDir _
-                                & Int(mdlAvi.Sys.structFileNo(0, .intArrayNo).intStart / POSITIONBIAS) _
+                                & Int(mdlAvi.Sys.structFileNo(0, .intArrayNo).intStart / 100) _
                                 & "\" _
                                 & Int(mdlAvi.Sys.structFileNo(0, .intArrayNo).intStart Mod 100) & ".dat"
                         Else
                             PrVarDatfilepath = mdlAvi.Sys.strRootDir _
-                                & Int(mdlAvi.Sys.structFileNo(0, .intArrayNo).intEvent / POSITIONBIAS) _
+                                & Int(mdlAvi.Sys.structFileNo(0, .intArrayNo).intEvent / 100) _
                                 & "\" _
                                 & Int(mdlAvi.Sys.structFileNo(0, .intArrayNo).intEvent Mod 100) & ".dat"
                         End If

@@ -85,19 +85,18 @@ Partial Public Class Frm_Main
                 If pintSwID = 0 Then    'ZoomIn
                     ' The path is the root plus the hundreds part as a folder and the remainder as
                     ' the file name, e.g. intStart 1205 gives "12\5.dat" with no leading zero.
-                    ' POSITIONBIAS and the literal 100 must stay equal for this split to hold.
-                    strFileName &= CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intStart / POSITIONBIAS)) & "\" & CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intStart Mod 100)) & ".dat"
+                    strFileName &= CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intStart / 100)) & "\" & CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intStart Mod 100)) & ".dat"
                     mdlAvi.PuFncThumbnail_MkAvi(strFileName, mdlAvi.Sys.structFileNo(0, intFileCnt).intStart, pintSwID, intFileCnt, strAllTitle_Al(intFileCnt))
                     ' Invoke runs on the UI thread and blocks this worker until the thumbnail
                     ' update returns.
                     Invoke(New SetDelegate(AddressOf PrSubMakeDspData_Thumbnail), pintSwID)
                 ElseIf pintSwID = 6 Then
-                    strFileName &= CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intStart / POSITIONBIAS)) & "\" & CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intStart Mod 100)) & ".dat"
+                    strFileName &= CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intStart / 100)) & "\" & CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intStart Mod 100)) & ".dat"
                     mdlAvi.PuFncThumbnail_MkAvi(strFileName, mdlAvi.Sys.structFileNo(0, intFileCnt).intStart, pintSwID, intFileCnt, strAllTitle_Pa(intFileCnt))
                     Invoke(New SetDelegate(AddressOf PrSubMakeDspData_Thumbnail), pintSwID)
                 Else
                     ' Modes 0 and 6 name files by intStart; all other modes use intEvent.
-                    strFileName &= CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intEvent / POSITIONBIAS)) & "\" & CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intEvent Mod 100)) & ".dat"
+                    strFileName &= CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intEvent / 100)) & "\" & CStr(Int(mdlAvi.Sys.structFileNo(0, intFileCnt).intEvent Mod 100)) & ".dat"
                     If pintSwID = 1 Then    'ZoomOut
                         mdlAvi.PuFncThumbnail_MkAvi(strFileName, mdlAvi.Sys.structFileNo(0, intFileCnt).intEvent, pintSwID, intFileCnt, strAllTitle_SW(intFileCnt))
                         Invoke(New SetDelegate(AddressOf PrSubMakeDspData_Thumbnail), pintSwID)

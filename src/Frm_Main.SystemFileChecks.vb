@@ -248,9 +248,9 @@ Partial Public Class Frm_Main
         Dim bytData() As Byte
 
         PrFncIniChkAviData01 = False
-        ' The folder is pFNo divided by POSITIONBIAS, rounded down. The file name is the last two
+        ' The folder is pFNo divided by 100, rounded down. The file name is the last two
         ' decimal digits, so 1234 gives 34.dat.
-        Dim strFileName As String = Sys.strRootDir & CStr(Int(pFNo / POSITIONBIAS)) & "\" & CStr(Int(pFNo Mod 100)) & ".dat"
+        Dim strFileName As String = Sys.strRootDir & CStr(Int(pFNo / 100)) & "\" & CStr(Int(pFNo Mod 100)) & ".dat"
         Try
             Using fs As New System.IO.FileStream(strFileName, FileMode.Open, FileAccess.Read)
                 ' ReDim with 512 gives 513 bytes. Read may return fewer, and the tail then stays zero.
@@ -298,7 +298,7 @@ Partial Public Class Frm_Main
 
         PrFncIniChkAviData = False
         Dim intStartAdr As Integer = PuFncGetStartAddr_dat(pFNo)
-        strFileName = Sys.strRootDir & CStr(Int(pFNo / POSITIONBIAS)) & "\" & CStr(Int(pFNo Mod 100)) & ".dat"
+        strFileName = Sys.strRootDir & CStr(Int(pFNo / 100)) & "\" & CStr(Int(pFNo Mod 100)) & ".dat"
         Dim intSize As Integer
         Dim intAdr As Integer
         Try
