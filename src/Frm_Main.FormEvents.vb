@@ -377,9 +377,9 @@ Partial Public Class Frm_Main
                     .Left = 0
                     .Top = 0
                     .Width = Me.Width
-                    ' 76 and DEF_POSX_START are subtracted from the form height to leave room
+                    ' 76 and 30 are subtracted from the form height to leave room
                     ' below the video for the controls.
-                    .Height = Me.Height - 76 - DEF_POSX_START
+                    .Height = Me.Height - 76 - 30
 
                 End With
 

@@ -302,11 +302,11 @@ Partial Public Class Frm_Main
         mdlAvi.Sys.intEventState = intEvType
 
         'カテゴリ名（SW,全検知など）の表示位置
-        Me.Labels(0).Left = DEF_POSX_START
+        Me.Labels(0).Left = 30
         Me.Labels(1).Left = 244
         Me.Labels(2).Left = 458
 
-        Me.Labels(3).Left = DEF_POSX_START
+        Me.Labels(3).Left = 30
         Me.Labels(4).Left = 244
         Me.Labels(5).Left = 458
 

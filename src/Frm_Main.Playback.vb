@@ -23,8 +23,8 @@ Partial Class Frm_Main
         Dim Blnchg As Boolean = False
         If mintModel = 4 Then
             ' The hit area is the plot strip or the legend column at X 1 to 28. Only model 4 also
-            ' accepts the legend row between Y 20 and DEF_POSX_START.
-            If eventArgs.X > DEF_POSX_START And eventArgs.X < sngPicGraphMouseDownXEnd And eventArgs.Y > 0 And eventArgs.Y < 100 Or eventArgs.X > 1 And eventArgs.X < 28 And (eventArgs.Y > DEF_POSY_END And eventArgs.Y < 100 Or eventArgs.Y > 20 And eventArgs.Y < DEF_POSX_START) Then
+            ' accepts the legend row between Y 20 and 30.
+            If eventArgs.X > DEF_POSX_START And eventArgs.X < sngPicGraphMouseDownXEnd And eventArgs.Y > 0 And eventArgs.Y < 100 Or eventArgs.X > 1 And eventArgs.X < 28 And (eventArgs.Y > DEF_POSY_END And eventArgs.Y < 100 Or eventArgs.Y > 20 And eventArgs.Y < 30) Then
                 Blnchg = True
             End If
         Else
@@ -118,7 +118,7 @@ Partial Class Frm_Main
                                 Else
                                     DspSet.blnG_C = True
                                 End If
-                            ElseIf (eventArgs.Y >= 20 And eventArgs.Y < DEF_POSX_START) Then
+                            ElseIf (eventArgs.Y >= 20 And eventArgs.Y < 30) Then
                                 ' Turning D on hides X, Y, Z and C. Turning it off restores X, Y
                                 ' and Z, with C off.
                                 If DspSet.blnG_D = True Then

@@ -244,7 +244,7 @@ Partial Public Class Frm_Main
         ' Validates the first 512 bytes of a .dat file: header bit 7 set, the file number at 56
         ' equal to pFNo, DEF_ENDER at 504 and the checksum at 508. With pFlg True the key is taken
         ' from offset 24; with False it must match pKey. The check succeeds only if the 16-bit
-        ' field at DEF_POSX_START is 1, and pVer is then read from offset 32.
+        ' field at 30 is 1, and pVer is then read from offset 32.
         Dim bytData() As Byte
 
         PrFncIniChkAviData01 = False
@@ -272,7 +272,7 @@ Partial Public Class Frm_Main
             ElseIf pKey <> System.BitConverter.ToUInt32(bytData, 24) Then
                 Exit Function
             End If
-            If System.BitConverter.ToUInt16(bytData, DEF_POSX_START) = 1 Then
+            If System.BitConverter.ToUInt16(bytData, 30) = 1 Then
                 pVer = System.BitConverter.ToUInt16(bytData, 32)
                 PrFncIniChkAviData01 = True
                 bytData = Nothing
