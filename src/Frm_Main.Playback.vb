@@ -285,8 +285,8 @@ Partial Class Frm_Main
 
                     Dim tmpDspHour_Int, tmpDspMin_Int, tmpDspSec_Int As Integer
                     tmpDspHour_Int = tmp_Date_Int \ 3600
-                    tmpDspMin_Int = (tmp_Date_Int \ DEF_POSY_END) Mod DEF_POSY_END
-                    tmpDspSec_Int = tmp_Date_Int Mod DEF_POSY_END
+                    tmpDspMin_Int = (tmp_Date_Int \ 60) Mod 60
+                    tmpDspSec_Int = tmp_Date_Int Mod 60
 
                     If Sys.MkAvi.intOverWrite = 1 Then
                         SBLbl_Position.ForeColor = System.Drawing.Color.DarkOrange
@@ -297,8 +297,8 @@ Partial Class Frm_Main
                                      & Format(tmpDspMin_Int, "00") & ":" _
                                      & Format(tmpDspSec_Int, "00") & " / " _
                                      & Format(tmpTime \ 3600, "00") & ":" _
-                                     & Format(tmpTime \ DEF_POSY_END Mod DEF_POSY_END, "00") & ":" _
-                                     & Format(tmpTime Mod DEF_POSY_END, "00")
+                                     & Format(tmpTime \ 60 Mod 60, "00") & ":" _
+                                     & Format(tmpTime Mod 60, "00")
 
                 End If
 
