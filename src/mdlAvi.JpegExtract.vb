@@ -368,7 +368,7 @@ Partial Module mdlAvi
         Try
             If PuFncDirExist(strJpgDir) = True Then
                 PuSubDlDir(strJpgDir)
-                Threading.Thread.Sleep(DEF_EOF_IOFST_1)
+                Threading.Thread.Sleep(80)
             End If
         Catch ex As Exception
         End Try
