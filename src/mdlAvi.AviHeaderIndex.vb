@@ -70,7 +70,7 @@ RETRY_POINT:
             Buffer.BlockCopy(pArr, pintNextOfs + &H14, pAvi, &H3C, &H4)    ' Ofs to dwSuggestedBufferSize
             Buffer.BlockCopy(pArr, pintNextOfs + &H14, pAvi, &H90, &H4)    ' Ofs to dwSuggestedBufferSize
             Buffer.BlockCopy(pArr, pintNextOfs + &H24, pAvi, &H40, &H4)    ' Ofs to biWidth
-            Buffer.BlockCopy(pArr, pintNextOfs + &H24, pAvi, DEF_AOF_CPADR, &H4)    ' Ofs to biWidth
+            Buffer.BlockCopy(pArr, pintNextOfs + &H24, pAvi, &HB0, &H4)    ' Ofs to biWidth
             Buffer.BlockCopy(pArr, pintNextOfs + &H28, pAvi, &H44, &H4)    ' Ofs to biHeight
             Buffer.BlockCopy(pArr, pintNextOfs + &H28, pAvi, &HB4, &H4)    ' Ofs to biHeight
             Buffer.BlockCopy(pArr, pintNextOfs + DEF_HOF_CODEC, pAvi, &H70, &H4)    ' Ofs to biCompression

@@ -38,7 +38,7 @@ Partial Module mdlAvi
         Buffer.BlockCopy(bytAllFile, ofs + 20, bytAviHeader, &H3C, 4)
         Buffer.BlockCopy(bytAllFile, ofs + 20, bytAviHeader, &H90, 4)
         Buffer.BlockCopy(bytAllFile, ofs + 36, bytAviHeader, &H40, 4)
-        Buffer.BlockCopy(bytAllFile, ofs + 36, bytAviHeader, DEF_AOF_CPADR, 4)
+        Buffer.BlockCopy(bytAllFile, ofs + 36, bytAviHeader, &HB0, 4)
         Buffer.BlockCopy(bytAllFile, ofs + 40, bytAviHeader, &H44, 4)
         Buffer.BlockCopy(bytAllFile, ofs + 40, bytAviHeader, &HB4, 4)
         Buffer.BlockCopy(bytAllFile, ofs + DEF_HOF_CODEC, bytAviHeader, &H70, 4)
