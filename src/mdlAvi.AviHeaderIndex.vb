@@ -87,7 +87,7 @@ RETRY_POINT:
                         pAvi(x) = 0
                     Next
                     Buffer.BlockCopy(System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes("JUNK"), 0, pAvi, &HD4, 4)
-                    pAvi(DEF_HOF_JPGSET) = &H18 '24
+                    pAvi(&HD8) = &H18 '24
                     pAvi(&HD9) = 1
                 End If
             Else
@@ -98,7 +98,7 @@ RETRY_POINT:
                         pAvi(x) = 0
                     Next
                     Buffer.BlockCopy(System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes("JUNK"), 0, pAvi, &HD4, 4)
-                    pAvi(DEF_HOF_JPGSET) = &H18 '24
+                    pAvi(&HD8) = &H18 '24
                     pAvi(&HD9) = 1
                 End If
             End If

@@ -59,7 +59,7 @@ Partial Module mdlAvi
         Next j
         Buffer.BlockCopy(Text.Encoding.GetEncoding("Shift_JIS").GetBytes("JUNK"), 0, bytAviHeader, 212, 4)
 
-        bytAviHeader(DEF_HOF_JPGSET) = &H18
+        bytAviHeader(216) = &H18
         bytAviHeader(217) = 1
 
         Buffer.BlockCopy(bytAviHeader, 0, bytData, 0, 512)
