@@ -600,7 +600,7 @@ Partial Friend Class FrmConfig_Pr4
         ' パスワード関連設定
         PrSubSetLog_PassWord(bytSetUp_Update(31856 + 96 * delidx + 12), 31856 + 96 * delidx)
         ' PCSスレッド管理WORDをの設定（DWORD）
-        Buffer.BlockCopy(bytSetUp_Update, DEF_UOF_PCSCNT, bytSetUp_Update, 31856 + 96 * delidx + 16, DEF_UOF_RECFMP)
+        Buffer.BlockCopy(bytSetUp_Update, DEF_UOF_PCSCNT, bytSetUp_Update, 31856 + 96 * delidx + 16, 80)
         ' 書込みインデックスの更新
         If runcnt > 99 Then     ' 領域オーバー
             ' When runcnt is 100 the ring is full, and delidx equals recidx, so the oldest entry
