@@ -836,7 +836,7 @@ Partial Public Class Frm_Main
             End If
 
             '目盛り線
-            If (CInt((PosX - DEF_POSX_START) * 10) Mod CInt(gintGrStep * POSITIONBIAS)) = 0 Then
+            If (CInt((PosX - DEF_POSX_START) * 10) Mod CInt(gintGrStep * 100.0)) = 0 Then
 
                 penGrLine.Brush = Brushes.DimGray
                 Call e.Graphics.DrawLine(penGrLine, PosX, 0, PosX, (100 - 0))
