@@ -572,8 +572,8 @@ PRO3_Pass:
             intRecInfoParkStart = intRecInfoAllStart + 16384                   '->REC_INFO_PARK
             intSwEvInfoStart = intRecInfoParkStart + 16384                     '->EV_SWEV_INFO
             intShockEvInfoAllStart = intSwEvInfoStart + 3584                      '->EV_SHOCKEV_INFO_ALL
-            intShockEvInfoParkStart = intShockEvInfoAllStart + DEF_UOF_Pr4_LOGADR '->EV_SHOCKEV_INFO_PARK
-            intSpdOverEvInfoStart = intShockEvInfoParkStart + DEF_UOF_Pr4_LOGADR '->EV_SPDOVEREV_INFO
+            intShockEvInfoParkStart = intShockEvInfoAllStart + 31744 '->EV_SHOCKEV_INFO_PARK
+            intSpdOverEvInfoStart = intShockEvInfoParkStart + 31744 '->EV_SPDOVEREV_INFO
             intTravelLogStart = intSpdOverEvInfoStart + 2048                    '->TRIP_LOG
             intTravelEvLogStart = intTravelLogStart + 120320             '->TRIP_EVLOG
             intParkingLogStart = intTravelEvLogStart + 76288           '->PARK_LOG

@@ -181,8 +181,8 @@ Partial Public Class Frm_Main
                     If PrFncChkSystemFileData(intRecInfoAllStart, intRecInfoAllStart + 16384, bytData, uintWrCnt) = False OrElse _
                        PrFncChkSystemFileData(intRecInfoParkStart, intRecInfoParkStart + 16384, bytData, uintWrCnt) = False OrElse _
                        PrFncChkSystemFileData(intSwEvInfoStart, intSwEvInfoStart + 3584, bytData, uintWrCnt) = False OrElse _
-                       PrFncChkSystemFileData(intShockEvInfoAllStart, intShockEvInfoAllStart + DEF_UOF_Pr4_LOGADR, bytData, uintWrCnt) = False OrElse _
-                       PrFncChkSystemFileData(intShockEvInfoParkStart, intShockEvInfoParkStart + DEF_UOF_Pr4_LOGADR, bytData, uintWrCnt) = False Then
+                       PrFncChkSystemFileData(intShockEvInfoAllStart, intShockEvInfoAllStart + 31744, bytData, uintWrCnt) = False OrElse _
+                       PrFncChkSystemFileData(intShockEvInfoParkStart, intShockEvInfoParkStart + 31744, bytData, uintWrCnt) = False Then
                         Exit Function
                     End If
                     If PrFncChkSystemFileData(intSpdOverEvInfoStart, intSpdOverEvInfoStart + 2048, bytData, uintWrCnt) = False Then
