@@ -191,7 +191,7 @@ Friend Class FrmConfig_v
                         pchk = pchk Xor bytSetUp_Update(DEF_UOF_PASADR + &H14)
                         ' This writes &HAA into the on/off byte, using the same two-mask XOR that
                         ' BtnSetPass_Click uses for PWOnOff.
-                        bytSetUp_Update(DEF_UOF_PASADR + DEF_UOF_SWEVST) = pchk Xor bytSetUp_Update(DEF_UOF_PASADR + &H15)
+                        bytSetUp_Update(DEF_UOF_PASADR + &H19) = pchk Xor bytSetUp_Update(DEF_UOF_PASADR + &H15)
                     End If
 
                     ' The desktop fallback gets the same array, which the first attempt has
@@ -723,7 +723,7 @@ Friend Class FrmConfig_v
                 ' offset or the word at 0.
                 Dim sw As Byte = .PWOnOff
                 sw = sw Xor pwArea(&H14)
-                pwArea(DEF_UOF_SWEVST) = sw Xor pwArea(&H15)
+                pwArea(&H19) = sw Xor pwArea(&H15)
 
                 If .PWOnOff = &H55 Then
                     sw = .PWord01
