@@ -793,7 +793,7 @@ Public Class frmMakeLog
         Dim i As Integer
         Dim intAccelerationCnt As Integer = 0                                   '急加速
         Dim intDecelerationCnt As Integer = 0                                   '急減速
-        Dim intOverSpeedCnt As Integer = 0                                      '最大速度超過
+        Dim intDsmSleepCnt As Integer = 0                                       '居眠り判定
         Dim intTravelCnt As Integer = 0                                         '走行時間中
         Dim intSwitchCnt As Integer = 0
         Dim intTotalCnt As Integer = 0
@@ -844,7 +844,7 @@ Public Class frmMakeLog
             If mintModel = 4 Then
                 '運転日報Pro4用
                 If DvLog(DEF_COL_NO_DSM_SLEEP, i) <> vbNullString Then     '居眠り判定
-                    intOverSpeedCnt = intOverSpeedCnt + CInt(DvLog(DEF_COL_NO_DSM_SLEEP, i))
+                    intDsmSleepCnt = intDsmSleepCnt + CInt(DvLog(DEF_COL_NO_DSM_SLEEP, i))
                 End If
                 If DvLog(DEF_COL_NO_DSM_CNT, i) <> vbNullString Then                                'セルに値があったら
                     intTravelCnt = intTravelCnt + CInt(DvLog(DEF_COL_NO_DSM_CNT, i))
@@ -903,7 +903,7 @@ Public Class frmMakeLog
         Dim i As Integer
         Dim intAccelerationCnt As Integer = 0                                   '急加速
         Dim intDecelerationCnt As Integer = 0                                   '急減速
-        Dim intOverSpeedCnt As Integer = 0                                      '最大速度超過
+        Dim intDsmSleepCnt As Integer = 0                                       '居眠り判定
         Dim intTravelCnt As Integer = 0                                         '走行時間中
         Dim intSwitchCnt As Integer = 0
         Dim intTotalCnt As Integer = 0
@@ -952,7 +952,7 @@ Public Class frmMakeLog
             If mintModel = 4 Then
                 '運転日報Pro4用
                 If DvLog(DEF_COL_NO_DSM_SLEEP, i) <> vbNullString Then     '居眠り判定
-                    intOverSpeedCnt = intOverSpeedCnt + CInt(DvLog(DEF_COL_NO_DSM_SLEEP, i))
+                    intDsmSleepCnt = intDsmSleepCnt + CInt(DvLog(DEF_COL_NO_DSM_SLEEP, i))
                 End If
                 If DvLog(DEF_COL_NO_DSM_MOVE, i) <> vbNullString Then     '移動判定
                     intDSM_move = intDSM_move + CInt(DvLog(DEF_COL_NO_DSM_MOVE, i))
@@ -984,7 +984,7 @@ Public Class frmMakeLog
         xlSheet.Range("AL11").Value = intSwitchCnt.ToString + " 回"           'サイドブレーキ件数
         ' The per-kind DSM counts are written only for model 4.
         If mintModel = 4 Then
-            xlSheet.Range("AV8").Value = intOverSpeedCnt.ToString + " 回"    '居眠り判定
+            xlSheet.Range("AV8").Value = intDsmSleepCnt.ToString + " 回"    '居眠り判定
             xlSheet.Range("AV9").Value = intDSM_move.ToString + " 回"        '移動判定
             xlSheet.Range("AV10").Value = intDSM_eye.ToString + " 回"        '脇見判定
             xlSheet.Range("AV11").Value = intDSM_circ.ToString + " 回"       '閉眼判定
