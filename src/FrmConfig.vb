@@ -180,7 +180,7 @@ Friend Class FrmConfig
                     ' Stores &HAA as the on/off byte at PASADR+&H19, in the XOR form used by
                     ' BtnSetPass_Click: &HAA xor byte &H14 xor byte &H15 of the password part.
                     ' With &H0F and &HF0 at those bytes, the stored byte is &H55.
-                    If bytSetUp_Update(7) = &H55S Or intCloseNo = 3 Then
+                    If bytSetUp_Update(DEF_UOF_PCINIT) = &H55S Or intCloseNo = 3 Then
                         Dim bytCalo As Byte = &HAAS
                         bytCalo = bytCalo Xor bytSetUp_Update(DEF_UOF_PASADR + &H14)
                         bytSetUp_Update(DEF_UOF_PASADR + &H19) = bytCalo Xor bytSetUp_Update(DEF_UOF_PASADR + &H15)
