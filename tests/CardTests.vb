@@ -59,6 +59,7 @@ Public Class CardTests
             SetSys("strTempDir", temp)
             Helpers.MakeApTemp(f, temp)
             Dim h = f.Handle 'PrSubMakeDspData hands each frame grab to the form through Invoke
+            Mdl.GetField("mBGW_Status").SetValue(Nothing, 0)    'no worker job yet, as at the program's start (see PlaybackTests)
             Helpers.CallPrivate(Mdl, "PuSubReadSystemFile", 0)
             Assert.Equal(3, SysOf("intCountChapter"))
             Helpers.CallPrivate(f, "PrSubMakeDspData_Ini", 0)

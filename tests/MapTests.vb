@@ -42,6 +42,7 @@ Public Class MapTests
         SetSys("strTempDir", temp)
         Helpers.MakeApTemp(f, temp)
         Dim h = f.Handle
+        Mdl.GetField("mBGW_Status").SetValue(Nothing, 0)    'no worker job yet, as at the program's start (see PlaybackTests)
         Mdl.GetMethod("PuSubReadSystemFile").Invoke(Nothing, {0})
         Helpers.CallPrivate(f, "PrSubMakeDspData_Ini", 0)
         Helpers.CallPrivate(f, "PrSubMakeDspData", 0, 6)
