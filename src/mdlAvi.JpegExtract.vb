@@ -19,12 +19,8 @@ Partial Module mdlAvi
         Dim Index As Integer
 
         'Jpgファイルを開く
-        Try
-            bytAllFile = IO.File.ReadAllBytes(pPath)
-            bytAviHeader = My.Resources.AviHeader_m
-        Catch ex As Exception
-            Throw
-        End Try
+        bytAllFile = IO.File.ReadAllBytes(pPath)
+        bytAviHeader = My.Resources.AviHeader_m
         ReDim bytData(10000)
 
         Index = BitConverter.ToInt32(bytFileManage, 16 + 24 * pFileNo)
@@ -177,11 +173,7 @@ Partial Module mdlAvi
         Dim Index As Integer
 
         'Jpgファイルを開く
-        Try
-            bytAllFile = IO.File.ReadAllBytes(pPath)
-        Catch ex As Exception
-            Throw
-        End Try
+        bytAllFile = IO.File.ReadAllBytes(pPath)
 
         Index = BitConverter.ToInt32(bytFileManage, 16 + 24 * pFileNo)
         If mintModel = 4 Then
@@ -255,11 +247,7 @@ Partial Module mdlAvi
         Dim pintLen As Integer
         Dim strJpgName As String
         'Jpgファイルを開く
-        Try
-            bytAllFile = IO.File.ReadAllBytes(pPath)
-        Catch ex As Exception
-            Throw
-        End Try
+        bytAllFile = IO.File.ReadAllBytes(pPath)
 
         'sd保存イメージの時
         pintLen = PrFncChkLen(System.BitConverter.ToInt32(bytAllFile, &H4), bytAllFile.Length)
@@ -287,11 +275,7 @@ Partial Module mdlAvi
         Dim pint As Integer
         Dim strJpgName As String
         'Jpgファイルを開く
-        Try
-            bytAllFile = IO.File.ReadAllBytes(pPath)
-        Catch ex As Exception
-            Throw
-        End Try
+        bytAllFile = IO.File.ReadAllBytes(pPath)
         With Sys
             ReDim bytData(PrFncChkLen(.structJpgSiz(0, pNo).intEvent, bytAllFile.Length))
             System.Buffer.BlockCopy(bytAllFile, 512 + .structOfsAdr(0, pNo).intEvent + 4, bytData, 0, UBound(bytData))
@@ -326,11 +310,7 @@ Partial Module mdlAvi
         Dim bytData() As Byte
 
         'Jpgファイルを開く
-        Try
-            bytData = IO.File.ReadAllBytes(pPath)
-        Catch ex As Exception
-            Throw
-        End Try
+        bytData = IO.File.ReadAllBytes(pPath)
 
         PuFncGetAllFrame = BitConverter.ToInt32(bytData, pDataAddr + DEF_HOF_FCAMADR + &HC)
 

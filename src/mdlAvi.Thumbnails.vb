@@ -35,14 +35,10 @@ Partial Module mdlAvi
         Dim intAviSize As Integer               'AVI全体サイズ
         Dim strTempPath As String               'テンポラリデータ用パス
 
-        Try
-            'データTemp0000.datを読み込む
-            bytData = File.ReadAllBytes(pPath)
+        'データTemp0000.datを読み込む
+        bytData = File.ReadAllBytes(pPath)
 
-            bytAvi = My.Resources.AviHeader_m     'コンバート用にヘッダを追記する
-        Catch ex As Exception
-            Throw
-        End Try
+        bytAvi = My.Resources.AviHeader_m     'コンバート用にヘッダを追記する
 
         'フレームの情報取得
         intFrmStart = System.BitConverter.ToInt32(bytFileManage, (24 * pFileNo) + 16)  'ファイルデータの先頭位置取得
@@ -207,11 +203,7 @@ Partial Module mdlAvi
             End If
 
             ' A read failure is passed on to the caller.
-            Try
-                bytData = PrFncFileRead(pPath, j, &H60)
-            Catch ex As Exception
-                Throw
-            End Try
+            bytData = PrFncFileRead(pPath, j, &H60)
 
             ' bytData holds only the 0x60 bytes read at j, so these indices count from j and match
             ' offsets 32 to 40 in PuFncGetThumbnail.
@@ -287,14 +279,10 @@ Partial Module mdlAvi
                 strTempPath = Sys.strTempDir & "ApTemp\Al\"
         End Select
 
-        Try
-            'データTemp0000.datを読み込む
-            bytData = File.ReadAllBytes(pPath)
+        'データTemp0000.datを読み込む
+        bytData = File.ReadAllBytes(pPath)
 
-            bytAvi = My.Resources.AviHeader_m     'コンバート用にヘッダを追記する
-        Catch ex As Exception
-            Throw
-        End Try
+        bytAvi = My.Resources.AviHeader_m     'コンバート用にヘッダを追記する
 
         bytTemp = New Byte(10000) {}
         Dim intFrmStart As Integer              'フレームスタート番地
@@ -497,14 +485,10 @@ Partial Module mdlAvi
 
         End If
 
-        Try
-            'データTemp0000.datを読み込む
-            bytData = File.ReadAllBytes(pPath)
+        'データTemp0000.datを読み込む
+        bytData = File.ReadAllBytes(pPath)
 
-            bytAvi = My.Resources.AviHeader_m     'コンバート用にヘッダを追記する
-        Catch ex As Exception
-            Throw
-        End Try
+        bytAvi = My.Resources.AviHeader_m     'コンバート用にヘッダを追記する
 
         bytTemp = New Byte(10000) {}
         Dim intFrmStart As Integer              'フレームスタート番地
