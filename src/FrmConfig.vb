@@ -402,7 +402,6 @@ Friend Class FrmConfig
             bytSet = UnicodeEncoding.Unicode.GetBytes(strSDNA)
         Else
             strSDNA = mMidB(txtSdName.Text, 0, &H20)
-            bytSet = UnicodeEncoding.Unicode.GetBytes(strSDNA)
             If Not txtSdName.Text.StartsWith(strSDNA, StringComparison.Ordinal) Then strSDNA = mMidB(txtSdName.Text, 0, &H1F)
             bytSet = UnicodeEncoding.Unicode.GetBytes(strSDNA)
         End If

@@ -484,7 +484,6 @@ Partial Friend Class FrmConfig_Pr4
         Else
             strValue = mMidB(txtSdName.Text, 0, &H20)
             '文字型に戻してから書庫名長を超えていないかを調べ
-            bytWork = System.Text.Encoding.Unicode.GetBytes(strValue)
             If Not txtSdName.Text.StartsWith(strValue, StringComparison.Ordinal) Then
                 strValue = mMidB(txtSdName.Text, 0, &H1F)
             End If
