@@ -257,7 +257,6 @@ Partial Public Class Frm_Main
                 ' Any failure to open returns False.
                 ReDim bytData(512)
                 fs.Read(bytData, 0, bytData.Length)
-                fs.Close()
             End Using
         Catch ex As Exception
             Exit Function
@@ -311,7 +310,6 @@ Partial Public Class Frm_Main
                 ReDim bytData(intSize)
                 fs.Seek(intStartAdr, SeekOrigin.Begin)
                 fs.Read(bytData, 0, bytData.Length)
-                fs.Close()
             End Using
         Catch ex As Exception
             Exit Function
