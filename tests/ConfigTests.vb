@@ -226,7 +226,8 @@ Public Class ConfigTests
 
     'Model 3: check box and list go together; speed event on turns the alarm on (100km/h), off again
     'when the erase question is declined; a kind changed from the file asks the erase question
-    '(いいえ undoes it, はい marks byte 4); all kinds off is refused. 録画データ消去 joins the save question; the log kind is 2 + &H20.
+    '(いいえ undoes it, はい marks byte 4); all kinds off is refused. 録画データ消去 joins the save
+    'question; the log kind is 2 + &H20.
     <Fact>
     Public Sub ControlRulesHoldAndTheEraseAnswerIsSaved()
         Dim root = NewCard(3)
