@@ -671,16 +671,15 @@ Partial Public Class Frm_Main
         End If
 
         ' A save exception is caught so that the unmanaged buffer and both bitmaps below are still
-        ' released.
+        ' released, and the function then returns False.
         Try
             bmp2.Save(IO.Path.GetFullPath(pstrFilePath), System.Drawing.Imaging.ImageFormat.Jpeg)
-
+            blnRet = True
         Catch ex As Exception
             Exit Try
         End Try
 
         'メモリ確保を解除する
-        blnRet = True
         ' bmp1 reads straight from this buffer, so nothing may draw from bmp1 after this line.
         Marshal.FreeHGlobal(lpDiBbuffer)
         'ビットマップリソースを解放する
