@@ -795,8 +795,8 @@ Partial Public Class Frm_Main
 
                 If mdlAvi.Sys.intErrorNo = 1 Then
 
-                    ' CancelAsync only sets CancellationPending. This loop does not read it, so
-                    ' the copy of this entry and all later entries still run.
+                    ' CancelAsync only sets CancellationPending. The loop reads it below, so a
+                    ' failed build is not copied and later entries are not built.
                     pWorker.CancelAsync()
                 End If
 
@@ -806,6 +806,7 @@ Partial Public Class Frm_Main
                 mdlAvi.DbDurat(0) = 0
                 intTotalTime = 0
                 gblnWLine = False
+                If pWorker.CancellationPending Then Exit For
 
                 strCopy_Src = (mdlAvi.Sys.MkAvi.strSavePath)
 
