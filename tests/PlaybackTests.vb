@@ -137,7 +137,8 @@ Public Class PlaybackTests
 
     'The stand-in opens the clip mdlAvi built (OpenFile, Pause): its duration is the file's frames
     'times frame time; the position moves with real time while running; and PrFncMkJpg_Export grabs
-    'the frame at the position in the colour of its source JPEG (frame 0 red, frame 1 blue).
+    'the frame at the position in the colour of its source JPEG (frame 0 red, frame 1 blue), and
+'reports False for a file it could not write.
     <Fact>
     Public Sub StandInPlaysTheBuiltClipAndGrabsItsFrames()
         Using f = ListedCard()
@@ -151,6 +152,7 @@ Public Class PlaybackTests
                 g.CurrentPosition = 1.5 / 11
                 c = Grab(f, g)
                 Assert.True(c.B > 200 AndAlso c.R < 60, c.ToString())
+                Assert.False(Helpers.CallPrivate(f, "PrFncMkJpg_Export", g, Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), "x.jpg"), 0))
                 g.Play()
                 Threading.Thread.Sleep(400)
                 Assert.InRange(g.CurrentPosition, 0.4, 1.0)
@@ -188,6 +190,24 @@ Public Class PlaybackTests
             Helpers.CallPrivate(Mdl, "PuSubMkAvi", 0, 0)
             Assert.Equal({1, 1}, {CInt(SysOf("intErrorNo")), CInt(Helpers.Field(Mdl, "ErrorNum"))})
             Assert.ThrowsAny(Of Exception)(Sub() Helpers.CallPrivate(Mdl, "PuSubMkAvi_ini", 0, 0))
+        End Using
+    End Sub
+
+    'The save job (BgWorker1 job 2) builds each checked entry and copies its clip folder to
+    '<path>Al<title>; an entry whose build stops on the block error is not copied.
+    <Fact>
+    Public Sub SaveJobCopiesTheBuiltClipAndNotAFailedOne()
+        Using f = ListedCard()
+            Dim out = Path.Combine(Path.GetTempPath(), "savejob_" & Guid.NewGuid().ToString("N"))
+            Mdl.GetField("mBGW_Data_Path").SetValue(Nothing, out & "\")
+            Dim worker As New ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
+            For Each key In {SysOf("uintSavPassKey2"), 0UI}
+                SetSys("uintSavPassKey2", key)
+                DirectCast(SysOf("intCheckSave"), Integer())(0) = 1
+                Helpers.CallPrivate(f, "PrSubBGW_DoWork_Make_Avi", worker, Nothing)
+            Next
+            Assert.Equal({"Al20240517102000"}, Directory.GetDirectories(out).Select(Function(d) Path.GetFileName(d)))
+            Assert.True(File.Exists(Path.Combine(out, "Al20240517102000", "20240517102000_0_0.avi")))
         End Using
     End Sub
 
