@@ -7,7 +7,7 @@ Friend Class FrmConfig_PC
     ''' 0 selects the save layout, any other value the AVI layout.
     ''' </summary>
     Friend intLoadStatus As Integer					'表示種判定（ファイル保存時０，ＰＣデータ表示遷移時２）
-    Friend intPlayStatus As Integer					'再生種（０：連続、１：イベント、２：ＳＷ，３：手動）
+    Friend intPlayStatus As Integer					'再生種（０：連続、１：ＳＷ、２：イベント，３：手動）
     Private intCheckNo As Integer                      '選択されたトラック番号
     Private blnNoEvent As Boolean
 
