@@ -330,7 +330,8 @@ Public Class ConfigTests
     End Sub
 
     'A setup.dat whose log sum fails opens on zeros the size of the whole file, and closing writes
-    'nothing; model 4's frame-rate byte 1 shows the first rate.
+    'nothing; so does a missing setup.dat in the model-3 forms (no End); model 4's frame-rate byte 1
+    'shows the first rate.
     <Fact>
     Public Sub BadSumOpensOnZerosAndFrameRateOneIsTheFirstRate()
         For Each model In {3, 4}
@@ -342,6 +343,16 @@ Public Class ConfigTests
             Assert.Equal(If(model = 4, &HA400, &H4400), DirectCast(Ctl(f, "bytSetUp"), Byte()).Length)
             Answer(AddressOf f.Close)
             Assert.Equal(s, File.ReadAllBytes(root & "setup.dat"))
+        Next
+        Dim root3 = NewCard(3)
+        For Each name In {"setup.dat", "Setup.dat"} : File.Delete(root3 & name) : Next
+        For Each form In {"FrmConfig", "FrmConfig_v"}
+            MainForm()
+            Dim f3 As Form = Activator.CreateInstance(Mdl.Assembly.GetType("PRO4View." & form), True)
+            f3.Show()
+            Assert.Equal(&H4400, DirectCast(Ctl(f3, "bytSetUp"), Byte()).Length)
+            Answer(AddressOf f3.Close)
+            Assert.False(File.Exists(root3 & "setup.dat"))
         Next
         Dim root4 = NewCard(4)
         Patch(root4, 4, 31, 1)
