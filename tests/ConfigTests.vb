@@ -86,11 +86,12 @@ Public Class ConfigTests
         Return CUInt(t And &HFFFFFFFFL)
     End Function
 
-    'Opens the form as PrSubSet_SDConfig does, no password pending (as after Frm_Main_Load).
-    Private Shared Function Open(model As Integer) As Form
+    'Opens the form as PrSubSet_SDConfig does, no password pending (as after Frm_Main_Load); form
+    'names another settings form of that model.
+    Private Shared Function Open(model As Integer, Optional form As String = Nothing) As Form
         MainForm()
         SetField("SetUp_PW_Set", "blnPwInOK", False)
-        Open = Activator.CreateInstance(Mdl.Assembly.GetType(If(model = 4, "PRO4View.FrmConfig_Pr4", "PRO4View.FrmConfig")), True)
+        Open = Activator.CreateInstance(Mdl.Assembly.GetType("PRO4View." & If(form, If(model = 4, "FrmConfig_Pr4", "FrmConfig"))), True)
         Open.Show()
     End Function
 
@@ -347,9 +348,7 @@ Public Class ConfigTests
         Dim root3 = NewCard(3)
         For Each name In {"setup.dat", "Setup.dat"} : File.Delete(root3 & name) : Next
         For Each form In {"FrmConfig", "FrmConfig_v"}
-            MainForm()
-            Dim f3 As Form = Activator.CreateInstance(Mdl.Assembly.GetType("PRO4View." & form), True)
-            f3.Show()
+            Dim f3 = Open(3, form)
             Assert.Equal(&H4400, DirectCast(Ctl(f3, "bytSetUp"), Byte()).Length)
             Answer(AddressOf f3.Close)
             Assert.False(File.Exists(root3 & "setup.dat"))

@@ -138,7 +138,7 @@ Public Class PlaybackTests
     'The stand-in opens the clip mdlAvi built (OpenFile, Pause): its duration is the file's frames
     'times frame time; the position moves with real time while running; and PrFncMkJpg_Export grabs
     'the frame at the position in the colour of its source JPEG (frame 0 red, frame 1 blue), and
-'reports False for a file it could not write.
+    'reports False for a file it could not write.
     <Fact>
     Public Sub StandInPlaysTheBuiltClipAndGrabsItsFrames()
         Using f = ListedCard()
